@@ -1,0 +1,53 @@
+Partial Class Settings
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblDevice As Label
+    Friend WithEvents cboCompany As ComboBox
+    Friend WithEvents cboDevice As ComboBox
+    Friend WithEvents TableLayoutPanel20 As TableLayoutPanel
+    Friend WithEvents TableLayoutPanel15 As TableLayoutPanel
+    Friend WithEvents TableLayoutPanel14 As TableLayoutPanel
+    Friend WithEvents chkVisitByDoubleClick As CheckBox
+    Friend WithEvents chkshowFlags As CheckBox
+    Friend WithEvents chkactivateCluster As CheckBox
+    Friend WithEvents chkQSODetails As CheckBox
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents TableLayoutPanel13 As TableLayoutPanel
+    Friend WithEvents chkDXDIGI As CheckBox
+    Friend WithEvents chkDXSSB As CheckBox
+    Friend WithEvents chkDXCW As CheckBox
+    Friend WithEvents chkDXLF As CheckBox
+    Friend WithEvents chkDX160m As CheckBox
+    Friend WithEvents chkDX80m As CheckBox
+    Friend WithEvents chkDX60m As CheckBox
+    Friend WithEvents chkDX40m As CheckBox
+    Friend WithEvents chkDX30m As CheckBox
+    Friend WithEvents chkDX20m As CheckBox
+    Friend WithEvents chkDX17m As CheckBox
+    Friend WithEvents chkDX15m As CheckBox
+    Friend WithEvents chkDX12m As CheckBox
+    Friend WithEvents chkDX10m As CheckBox
+    Friend WithEvents chkDX6m As CheckBox
+    Friend WithEvents chkDX4m As CheckBox
+    Friend WithEvents chkDX2m As CheckBox
+    Friend WithEvents chkDX70cm As CheckBox
+    Friend WithEvents TableLayoutPanel22 As TableLayoutPanel
+    Friend WithEvents gbAlertSettings As GroupBox
+    Friend WithEvents TableLayoutPanel17 As TableLayoutPanel
+    Friend WithEvents chkDXAlarmEnabled As CheckBox
+    Friend WithEvents dgvDXAlert As DataGridView
+    Friend WithEvents TableLayoutPanel18 As TableLayoutPanel
+    Friend WithEvents btnTestPush As Button
+    Friend WithEvents btnDelete As Button
+    Friend WithEvents btnChange As Button
+    Friend WithEvents btnNew As Button
+    Friend WithEvents lblDXKindOfAlert As Label
+    Friend WithEvents tblLayoutAlert As TableLayoutPanel
+    Friend WithEvents lblDXOnlyIfHidden As Label
+    Friend WithEvents lblDXInfoPushToPhone As Label
+    Friend WithEvents lblDXInfoVoiceIfActive As Label
+    Friend WithEvents lblDXInfoMSGB As Label
+    Friend WithEvents chkDXSignalSound As CheckBox
+    Friend WithEvents chkDXMessageBox As CheckBox
+    Friend WithEvents chkDXVoiceMessage As CheckBox
+End Class

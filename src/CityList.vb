@@ -487,7 +487,7 @@ Public Class CityList
             Return resultList(0)
         Else
             lbAuswahl.Items.Clear()
-            For Each loc In resultList
+            For Each loc As GeoLocation In resultList
                 lbAuswahl.Items.Add(loc.DisplayName)
             Next
             Me.Opacity = 1
@@ -519,7 +519,7 @@ Public Class CityList
             ' Any failure, a timeout after 5 s or a non-OK status yields an empty string, so a
             ' missing local time never stops the distance result.
             Using cts As New CancellationTokenSource(TimeSpan.FromSeconds(5))
-                Dim antwort = Await client.GetStringAsync(url, cts.Token)
+                Dim antwort = Await (Await client.GetAsync(url, cts.Token)).EnsureSuccessStatusCode().Content.ReadAsStringAsync()
                 Dim json = JObject.Parse(antwort)
                 If json("status") Is Nothing OrElse json("status").ToString() <> "OK" Then
                     Return ""
@@ -574,7 +574,7 @@ Public Class CityList
     Private Function RemoveSimilarLocations(ByVal list As List(Of GeoLocation)) As List(Of GeoLocation)
         Dim result As New List(Of GeoLocation)()
 
-        For Each loc In list
+        For Each loc As GeoLocation In list
             Dim currentNormalized = NormalizeForSimilarity(loc.DisplayName)
             Dim isSimilar As Boolean = False
 

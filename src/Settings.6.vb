@@ -74,7 +74,7 @@ Partial Public Class Settings
         If cboCompany.SelectedItem IsNot Nothing Then
             Dim selectedCompany As String = cboCompany.SelectedItem.ToString()
             For Each device As RigDefinition In rigs _
-            .Where(Function(r) r.Company = selectedCompany) _
+            .Where(Function(r) r.Manufacturer = selectedCompany) _
             .OrderBy(Function(r) r.Model)
                 cboDevice.Items.Add(device.Model)
             Next

@@ -201,7 +201,7 @@ Public Class VE7CCClient
         Dim text = recentText
         If text.Length > 512 Then text = text.Substring(text.Length - 512)
 
-        Dim lines = text.Replace(vbCrLf, vbLf).Replace(vbCr, vbLf).Split(ControlChars.Lf, StringSplitOptions.RemoveEmptyEntries)
+        Dim lines = text.Replace(vbCrLf, vbLf).Replace(vbCr, vbLf).Split({ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
         If lines.Length = 0 Then Return False
 
         ' A command prompt is a last non-empty line ending in ">".

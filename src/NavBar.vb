@@ -1,0 +1,45 @@
+''' <summary>
+''' A bar window with a button for each of the main window's commands. Its position and size are
+''' kept in My.Settings (myNavBarLeft/Top/Width/Height).
+''' </summary>
+Public Class NavBar
+    Inherits Form
+
+    Private ReadOnly mainForm As Form1
+    Private ReadOnly buttons As New FlowLayoutPanel With {.Dock = DockStyle.Fill}
+    Private ReadOnly btnSettings As Button
+
+    Public Sub New(owner As Form1)
+        mainForm = owner
+        Text = "NavBar"
+        FormBorderStyle = FormBorderStyle.SizableToolWindow
+        ShowInTaskbar = False
+        StartPosition = FormStartPosition.Manual
+        Bounds = New Rectangle(CInt(My.Settings.myNavBarLeft), CInt(My.Settings.myNavBarTop),
+                               My.Settings.myNavBarWidth, My.Settings.myNavBarHeight)
+        Controls.Add(buttons)
+        btnSettings = AddButton("F11 Einstellungen", AddressOf mainForm.ToggleSettings)
+    End Sub
+
+    Private Function AddButton(text As String, command As Action) As Button
+        Dim btn As New Button With {.Text = text, .AutoSize = True, .Tag = text}
+        AddHandler btn.Click, Sub() command()
+        buttons.Controls.Add(btn)
+        Return btn
+    End Function
+
+    ''' <summary>
+    ''' True while the Settings window is open: its button is then disabled.
+    ''' </summary>
+    Public Sub SetSettingsButtonsEnabled(enabled As Boolean)
+        btnSettings.Enabled = Not enabled
+    End Sub
+
+    Private Sub NavBar_ResizeEnd(sender As Object, e As EventArgs) Handles Me.ResizeEnd, Me.Move
+        If Not Visible Then Return
+        My.Settings.myNavBarLeft = Left
+        My.Settings.myNavBarTop = Top
+        My.Settings.myNavBarWidth = Width
+        My.Settings.myNavBarHeight = Height
+    End Sub
+End Class

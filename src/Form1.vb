@@ -21,12 +21,21 @@ Public Class Form1
     Public LastBearing As String = ""
 
     Private WithEvents settingsWindow As Settings
+    Private magnifier As MagnifierForm
+
+    ' The country file in DatenManager's line format (Country|PFX,PFX|Capital|Zoom), beside the program.
+    Private ReadOnly countryFile As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Countries.txt")
+
+    ' Map stand-in (the WebView2 map renderer does not run here): the two points, as lon/lat.
+    Private mapPoints As PointF()
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         tbMyCall.Text = My.Settings.MyCall
         AddHandler My.Settings.PropertyChanged, AddressOf MySettings_PropertyChanged
         SpeechManager.RegisterForm(Me)
         ShowNavBar(My.Settings.myNavBarVisible)
+        LoadCountries()
+        If My.Settings.myMagnifier Then ToggleMagnifier()
     End Sub
 
     Private Sub Form1_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
@@ -53,14 +62,75 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
-        Select Case e.KeyCode
+        If RunKey(e.KeyData) Then
+            e.Handled = True
+            e.SuppressKeyPress = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Runs the job of a main-window key (also for the NavBar's buttons). While the key
+    ''' description mode is on, every key but F1 only speaks its description. Returns False for a
+    ''' key without a job here.
+    ''' </summary>
+    Public Function RunKey(keyData As Keys) As Boolean
+        If Tastenbeschreibungsmodus.IstAktiv AndAlso keyData <> Keys.F1 Then
+            SpeechManager.SpeakAlways(Tastenbeschreibungsmodus.BeschreibungFuerTaste(New KeyEventArgs(keyData)))
+            Return True
+        End If
+        If magnifier IsNot Nothing AndAlso Not magnifier.IsDisposed AndAlso (keyData And Keys.Alt) = Keys.Alt Then
+            ' Magnifier: Alt+arrows move it, Alt+Shift+arrows resize it.
+            Dim key = keyData And Keys.KeyCode
+            Dim dx = If(key = Keys.Left, -20, If(key = Keys.Right, 20, 0))
+            Dim dy = If(key = Keys.Up, -20, If(key = Keys.Down, 20, 0))
+            If dx = 0 AndAlso dy = 0 Then Return False
+            If (keyData And Keys.Shift) = Keys.Shift Then magnifier.ResizeBy(dx, dy) Else magnifier.MoveBy(dx, dy)
+            Return True
+        End If
+        Select Case keyData
+            Case Keys.F1
+                Tastenbeschreibungsmodus.IstAktiv = Not Tastenbeschreibungsmodus.IstAktiv
+                SpeechManager.SpeakAlways("Tastenbeschreibung " & If(Tastenbeschreibungsmodus.IstAktiv, "ein", "aus"))
+            Case Keys.F7
+                AnnounceDistance()
+            Case Keys.F8
+                ToggleMagnifier()
+            Case Keys.Control Or Keys.F8
+                If magnifier IsNot Nothing AndAlso Not magnifier.IsDisposed Then magnifier.CycleZoom()
+            Case Keys.F9
+                My.Settings.myHelp = Not My.Settings.myHelp
+                My.Settings.Save()
+                SpeechManager.SpeakAlways("Sprachausgabe " & If(My.Settings.myHelp, "ein", "aus"))
+            Case Keys.F10
+                OpenCityList()
             Case Keys.F11
                 ToggleSettings()
+            Case Keys.Delete
+                For Each tb In {tbCall, tbQTH, tbLocator, tbDistance}
+                    tb.Clear()
+                Next
+                SpeechManager.Speak("Eingabefelder gelöscht")
+            Case Keys.Control Or Keys.S
+                UserProfileBackup.ExportUserProfile(UserProfileBackup.ProfilePath())
+                MessageBox.Show("QuickLog-Profil erfolgreich gesichert.", "QuickLog", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Case Keys.Control Or Keys.R
+                RestoreProfile()
             Case Else
-                Return
+                Return False
         End Select
-        e.Handled = True
-        e.SuppressKeyPress = True
+        Return True
+    End Function
+
+    Private Sub RestoreProfile()
+        If MessageBox.Show("Persönliche Daten aus der Sicherung wiederherstellen?", "QuickLog", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then Return
+        Try
+            UserProfileBackup.ImportUserProfile(UserProfileBackup.ProfilePath())
+            My.Settings.Reload()
+            tbMyCall.Text = My.Settings.MyCall
+            MessageBox.Show("QuickLog-Profil erfolgreich wiederhergestellt", "QuickLog", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Catch ex As Exception
+            MessageBox.Show("Wiederherstellung fehlgeschlagen:" & vbCrLf & ex.Message, "QuickLog", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
 
     ''' <summary>
@@ -76,6 +146,43 @@ Public Class Form1
     End Sub
 
     Private Sub settingsWindow_CatSettingsChanged(sender As Object, e As EventArgs) Handles settingsWindow.CatSettingsChanged
+    End Sub
+
+    ''' <summary>
+    ''' F8: opens the magnifier at its saved place and zoom, or closes it (myMagnifier follows).
+    ''' </summary>
+    Private Sub ToggleMagnifier()
+        If magnifier IsNot Nothing AndAlso Not magnifier.IsDisposed AndAlso magnifier.Visible Then
+            magnifier.Hide()
+            magnifier.SaveCurrentState()
+            magnifier.Close()
+            SpeechManager.Speak("Lupe aus")
+        Else
+            If magnifier IsNot Nothing Then magnifier.Dispose()
+            magnifier = New MagnifierForm()
+            magnifier.Show()
+            SpeechManager.Speak("Lupe ein")
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' F10: distance from the own QTH to the partner's QTH or locator; CityList hands the results
+    ''' back to this window.
+    ''' </summary>
+    Private Sub OpenCityList()
+        Dim cityList As New CityList With {.Locator2 = tbLocator.Text.Trim()}
+        cityList.tbQTH1.Text = My.Settings.MyQTH
+        cityList.tbQTH2.Text = tbQTH.Text.Trim()
+        cityList.Show(Me)
+    End Sub
+
+    Private Sub AnnounceDistance()
+        If tbDistance.Text.Trim() = "" Then
+            SpeechManager.SpeakAlways("Noch keine Distanz berechnet.")
+        Else
+            SpeechManager.SpeakAlways($"Distanz {tbDistance.Text} Kilometer. Richtung {LastBearing}. {UTCTime}. " &
+                                      $"Ortszeit eigener Standort {LocalTime1}. Ortszeit Gegenstation {LocalTime2}.")
+        End If
     End Sub
 
     ''' <summary>
@@ -99,11 +206,54 @@ Public Class Form1
         End Using
     End Function
 
+    ' ******************** Länderliste ********************
+    Private Sub LoadCountries()
+        cbxCountries.Items.Clear()
+        If Not IO.File.Exists(countryFile) Then Return
+        For Each line In IO.File.ReadAllLines(countryFile, System.Text.Encoding.UTF8)
+            Dim parts = line.Split("|"c)
+            If parts.Length >= 2 AndAlso parts(0).Trim() <> "" Then cbxCountries.Items.Add(parts(0).Trim())
+        Next
+    End Sub
+
+    Private Sub btnAddCountry_Click(sender As Object, e As EventArgs) Handles btnAddCountry.Click
+        Dim country = New DatenManager().ExecuteAddProcess(countryFile)
+        If country Is Nothing Then Return
+        LoadCountries()
+        cbxCountries.SelectedItem = country
+    End Sub
+
     ' ******************** Karte ********************
     Public Sub ZeigeZweiPunkteAufKarte(lat1 As Double, lon1 As Double, lat2 As Double, lon2 As Double,
                                        label1 As String, label2 As String, label3 As String, label4 As String,
                                        label5 As String, label6 As String, label7 As String, label8 As String,
                                        label9 As String, label10 As String, label11 As String, label12 As String)
+        Dim labels = {label1, label2, label3, label4, label5, label6, label7, label8, label9, label10, label11, label12}
+        mapPoints = {New PointF(CSng(lon1), CSng(lat1)), New PointF(CSng(lon2), CSng(lat2))}
+        pnlMap.Tag = String.Join(" | ", {FormatPoint(1, lat1, lon1), FormatPoint(2, lat2, lon2)}.
+                                 Concat(labels.Where(Function(l) Not String.IsNullOrWhiteSpace(l))))
+        pnlMap.Invalidate()
+    End Sub
+
+    Private Shared Function FormatPoint(number As Integer, lat As Double, lon As Double) As String
+        Dim inv = Globalization.CultureInfo.InvariantCulture
+        Return $"{number}: {lat.ToString("0.000", inv)}, {lon.ToString("0.000", inv)}"
+    End Function
+
+    ''' <summary>
+    ''' Plain world map stand-in: longitude and latitude drawn straight onto the panel, the two
+    ''' points joined by a line, the coordinates and labels written below.
+    ''' </summary>
+    Private Sub pnlMap_Paint(sender As Object, e As PaintEventArgs) Handles pnlMap.Paint
+        If mapPoints Is Nothing Then Return
+        Dim w = pnlMap.ClientSize.Width, h = pnlMap.ClientSize.Height - 20
+        Dim onMap = mapPoints.Select(Function(p) New PointF((p.X + 180) / 360 * w, (90 - p.Y) / 180 * h)).ToArray()
+        e.Graphics.DrawLine(Pens.Gray, onMap(0), onMap(1))
+        For i = 0 To 1
+            e.Graphics.FillEllipse(If(i = 0, Brushes.Blue, Brushes.Red), onMap(i).X - 4, onMap(i).Y - 4, 8, 8)
+            e.Graphics.DrawString(CStr(i + 1), pnlMap.Font, Brushes.Black, onMap(i).X + 5, onMap(i).Y - 5)
+        Next
+        e.Graphics.DrawString(CStr(pnlMap.Tag), pnlMap.Font, Brushes.Black, 2, h + 2)
     End Sub
 
     ' ******************** DX-Cluster ********************

@@ -18,12 +18,23 @@ Public Class NavBar
         Bounds = New Rectangle(CInt(My.Settings.myNavBarLeft), CInt(My.Settings.myNavBarTop),
                                My.Settings.myNavBarWidth, My.Settings.myNavBarHeight)
         Controls.Add(buttons)
-        btnSettings = AddButton("F11 Einstellungen", AddressOf mainForm.ToggleSettings)
+        btnSettings = AddButton("F11 Einstellungen", Keys.F11)
+        AddButton("F1 Tastenbeschreibung", Keys.F1)
+        AddButton("F7 Ansage", Keys.F7)
+        AddButton("F8 Lupe", Keys.F8)
+        AddButton("F9 Sprachausgabe", Keys.F9)
+        AddButton("F10 Distanz", Keys.F10)
+        AddButton("Entf Löschen", Keys.Delete)
+        AddButton("Strg+S Profil sichern", Keys.Control Or Keys.S)
+        AddButton("Strg+R Profil wiederherstellen", Keys.Control Or Keys.R)
     End Sub
 
-    Private Function AddButton(text As String, command As Action) As Button
+    ''' <summary>
+    ''' Each button runs the same job as its key in the main window.
+    ''' </summary>
+    Private Function AddButton(text As String, key As Keys) As Button
         Dim btn As New Button With {.Text = text, .AutoSize = True, .Tag = text}
-        AddHandler btn.Click, Sub() command()
+        AddHandler btn.Click, Sub() mainForm.RunKey(key)
         buttons.Controls.Add(btn)
         Return btn
     End Function

@@ -235,9 +235,7 @@ Partial Public Class Settings
             ' SuppressKeyPress keeps the shortcut key from being typed into the focused text box.
             e.Handled = True
             e.SuppressKeyPress = True
-            Dim backupFolder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "QuickLog")
-            IO.Directory.CreateDirectory(backupFolder)
-            Dim backupPath As String = IO.Path.Combine(backupFolder, "QuickLog_Profile.dat")
+            Dim backupPath As String = UserProfileBackup.ProfilePath()
             UserProfileBackup.ExportUserProfile(backupPath)
             MessageBox.Show("QuickLog-Profil erfolgreich gesichert.", "QuickLog", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
@@ -246,9 +244,7 @@ Partial Public Class Settings
         If e.Control AndAlso e.KeyCode = Keys.R Then
             e.Handled = True
             e.SuppressKeyPress = True
-            Dim backupFolder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "QuickLog")
-            IO.Directory.CreateDirectory(backupFolder)
-            Dim backupPath As String = IO.Path.Combine(backupFolder, "QuickLog_Profile.dat")
+            Dim backupPath As String = UserProfileBackup.ProfilePath()
             ' Only an explicit No cancels; this dialog offers nothing else.
             If MessageBox.Show("Persönliche Daten aus der Sicherung wiederherstellen?", "QuickLog", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.No Then
                 Try

@@ -9,6 +9,15 @@ Imports System.Security.Cryptography
 ''' </summary>
 Public Class UserProfileBackup
 
+    ''' <summary>
+    ''' The profile file that Ctrl+S writes and Ctrl+R reads, in both the main and the Settings window.
+    ''' </summary>
+    Public Shared Function ProfilePath() As String
+        Dim backupFolder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "QuickLog")
+        IO.Directory.CreateDirectory(backupFolder)
+        Return IO.Path.Combine(backupFolder, "QuickLog_Profile.dat")
+    End Function
+
     Public Shared Sub ExportUserProfile(filePath As String)
         ' Every value is stored as a string. Booleans and integers go through ToString and are
         ' parsed back on import. The keys must match those read in ImportUserProfile, or the

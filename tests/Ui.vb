@@ -9,6 +9,9 @@ Imports System.Threading
 Friend Module Ui
     Public ReadOnly Messages As New List(Of String)
     Public MessageBoxAnswer As DialogResult = DialogResult.OK
+    ''' <summary>Called once for each other modal dialog that opens (input boxes, selectors).</summary>
+    Public OnDialog As Action(Of Form)
+    Private ReadOnly answeredDialogs As New HashSet(Of Form)
     Private ReadOnly speech As New StringWriter()
     Private answerer As Windows.Forms.Timer
 
@@ -22,6 +25,7 @@ Friend Module Ui
 
     ''' <summary>Closes every open window, so the next test starts afresh.</summary>
     Public Sub CloseAll()
+        OnDialog = Nothing
         For Each f In Application.OpenForms.Cast(Of Form)().Reverse().ToList()
             f.Close()
         Next
@@ -83,6 +87,9 @@ Friend Module Ui
             Dim textField = box.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
             Messages.Add(CStr(textField.GetValue(box)))
             box.DialogResult = MessageBoxAnswer
+        Next
+        For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.GetType().Name <> "MessageBoxForm").ToList()
+            If OnDialog IsNot Nothing AndAlso answeredDialogs.Add(dialog) Then OnDialog(dialog)
         Next
     End Sub
 End Module

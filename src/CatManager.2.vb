@@ -219,7 +219,7 @@ Partial Public Class CatManager
             Try
                 ' Clamp value to valid range and truncate to a multiple of 10
                 frequency = Math.Max(10, Math.Min(3200, frequency))
-                frequency = frequency \ 10 * 10
+                frequency = (frequency \ 10) * 10
                 Dim valueStr As String = frequency.ToString("0000")
 
                 serial.Write("CO01" & valueStr & ";")
@@ -532,15 +532,15 @@ Partial Public Class CatManager
             Try
                 Dim index As Integer
                 Select Case value
-                    Case 200 : index = 0 : Exit Select
-                    Case 400 : index = 1 : Exit Select
-                    Case 600 : index = 2 : Exit Select
-                    Case 850 : index = 3 : Exit Select
-                    Case 1100 : index = 4 : Exit Select
-                    Case 1350 : index = 5 : Exit Select
-                    Case 1500 : index = 6 : Exit Select
-                    Case 1650 : index = 7 : Exit Select
-                    Case 1800 : index = 8 : Exit Select
+                    Case 200 : index = 1 : Exit Select
+                    Case 400 : index = 2 : Exit Select
+                    Case 600 : index = 3 : Exit Select
+                    Case 850 : index = 4 : Exit Select
+                    Case 1100 : index = 5 : Exit Select
+                    Case 1350 : index = 6 : Exit Select
+                    Case 1500 : index = 7 : Exit Select
+                    Case 1650 : index = 8 : Exit Select
+                    Case 1800 : index = 9 : Exit Select
                     Case 1950 : index = 10 : Exit Select
                     Case 2100 : index = 11 : Exit Select
                     Case 2200 : index = 12 : Exit Select

@@ -21,6 +21,9 @@ Public Class Form1
     Public LastBearing As String = ""
 
     Private WithEvents settingsWindow As Settings
+    Private WithEvents tmrTBW As New Timer()
+    Private tbwChannels As New List(Of KeyValuePair(Of Integer, Double))
+    Private tbwIndex As Integer
     Private magnifier As MagnifierForm
 
     ' The country file in DatenManager's line format (Country|PFX,PFX|Capital|Zoom), beside the program.
@@ -36,10 +39,14 @@ Public Class Form1
         ShowNavBar(My.Settings.myNavBarVisible)
         LoadCountries()
         If My.Settings.myMagnifier Then ToggleMagnifier()
+        ConnectCat()
     End Sub
 
     Private Sub Form1_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         RemoveHandler My.Settings.PropertyChanged, AddressOf MySettings_PropertyChanged
+        StopTBW()
+        tmrCAT.Stop()
+        Cat.Disconnect()
     End Sub
 
     ''' <summary>
@@ -146,7 +153,63 @@ Public Class Form1
     End Sub
 
     Private Sub settingsWindow_CatSettingsChanged(sender As Object, e As EventArgs) Handles settingsWindow.CatSettingsChanged
+        ConnectCat()
     End Sub
+
+    ' ******************** CAT ********************
+    ''' <summary>
+    ''' (Re)connects Cat to myComPort at myBaudrate when myCatEnabled, and polls it every
+    ''' myPollInterval ms. CatManager speaks over a serial port only, whatever the connection type.
+    ''' </summary>
+    Private Sub ConnectCat()
+        tmrCAT.Stop()
+        If Cat.IsConnected Then Cat.Disconnect()
+        If Not My.Settings.myCatEnabled Then Return
+        Dim baudrate As Integer
+        Integer.TryParse(My.Settings.myBaudrate, baudrate)
+        Cat.Connect(My.Settings.myComPort, baudrate)
+        If Not Cat.IsConnected Then Return
+        If My.Settings.myTunerAlwaysOn Then Cat.SetAntennaTuner(True)
+        If My.Settings.myDNRAlwaysOn Then Cat.SetDNR(True)
+        tmrCAT.Interval = Math.Max(100, My.Settings.myPollInterval)
+        tmrCAT.Start()
+    End Sub
+
+    Private Sub Cat_StatusChanged(text As String) Handles Cat.StatusChanged
+        If InvokeRequired Then
+            BeginInvoke(Sub() Cat_StatusChanged(text))
+            Return
+        End If
+        lblCatStatus.Text = "CAT: " & text
+        SpeechManager.Speak("CAT " & text)
+    End Sub
+
+    Private Sub tmrCAT_Tick(sender As Object, e As EventArgs) Handles tmrCAT.Tick
+        If Not Cat.IsConnected Then
+            tmrCAT.Stop()
+            Return
+        End If
+        AktuelleFrequenz = Cat.GetFrequency()
+        AktuellesBand = BandFromFrequency(AktuelleFrequenz)
+        AktuellerMode = Cat.GetMode()
+        lblRadio.Text = $"{AktuelleFrequenz / 1000000.0:0.000000} MHz   {AktuellesBand}   {AktuellerMode}"
+    End Sub
+
+    ''' <summary>
+    ''' The amateur band of a frequency in Hz, named as in the DX filters and alarm rules ("20m",
+    ''' "70cm", "LF"); "" outside the bands.
+    ''' </summary>
+    Public Shared Function BandFromFrequency(hz As Long) As String
+        Dim bands = {("LF", 135700L, 479000L), ("160m", 1810000L, 2000000L), ("80m", 3500000L, 4000000L),
+                     ("60m", 5350000L, 5450000L), ("40m", 7000000L, 7300000L), ("30m", 10100000L, 10150000L),
+                     ("20m", 14000000L, 14350000L), ("17m", 18068000L, 18168000L), ("15m", 21000000L, 21450000L),
+                     ("12m", 24890000L, 24990000L), ("10m", 28000000L, 29700000L), ("6m", 50000000L, 54000000L),
+                     ("4m", 70000000L, 70500000L), ("2m", 144000000L, 148000000L), ("70cm", 430000000L, 440000000L)}
+        For Each band In bands
+            If hz >= band.Item2 AndAlso hz <= band.Item3 Then Return band.Item1
+        Next
+        Return ""
+    End Function
 
     ''' <summary>
     ''' F8: opens the magnifier at its saved place and zoom, or closes it (myMagnifier follows).
@@ -264,12 +327,51 @@ Public Class Form1
     End Sub
 
     ' ******************** Tri-Band-Watch ********************
+    ''' <summary>
+    ''' True while the Tri-Band-Watch switches the radio between its memory channels.
+    ''' </summary>
     Public ReadOnly Property IsTBWRunning As Boolean
+        Get
+            Return tmrTBW.Enabled
+        End Get
+    End Property
 
+    ''' <summary>
+    ''' Switches the radio between the TBW memory channels set in Settings (myTBWMemoryMain,
+    ''' myTBWMemory2, myTBWMemory3), each for its dwell time in seconds; channels outside 1..99 or
+    ''' without a dwell time are left out, and at least two are needed.
+    ''' </summary>
     Public Sub StartTBW()
+        tbwChannels = {New KeyValuePair(Of Integer, Double)(My.Settings.myTBWMemoryMain, My.Settings.myTBWTimeMain),
+                       New KeyValuePair(Of Integer, Double)(My.Settings.myTBWMemory2, My.Settings.myTBWTime2),
+                       New KeyValuePair(Of Integer, Double)(My.Settings.myTBWMemory3, My.Settings.myTBWTime3)}.
+                       Where(Function(c) c.Key >= 1 AndAlso c.Key <= 99 AndAlso c.Value > 0).ToList()
+        If tbwChannels.Count < 2 OrElse Not Cat.IsConnected Then Return
+        tbwIndex = 0
+        SwitchTBWChannel()
+        SpeechManager.Speak("Tri-Band-Watch ein")
     End Sub
 
+    ''' <summary>
+    ''' Stops the watch and returns the radio to the main channel.
+    ''' </summary>
     Public Sub StopTBW()
+        If Not IsTBWRunning Then Return
+        tmrTBW.Stop()
+        Cat.SetMemoryChannel(tbwChannels(0).Key)
+        SpeechManager.Speak("Tri-Band-Watch aus")
+    End Sub
+
+    Private Sub tmrTBW_Tick(sender As Object, e As EventArgs) Handles tmrTBW.Tick
+        tbwIndex = (tbwIndex + 1) Mod tbwChannels.Count
+        SwitchTBWChannel()
+    End Sub
+
+    Private Sub SwitchTBWChannel()
+        tmrTBW.Stop()
+        Cat.SetMemoryChannel(tbwChannels(tbwIndex).Key)
+        tmrTBW.Interval = Math.Max(1, CInt(tbwChannels(tbwIndex).Value * 1000))
+        tmrTBW.Start()
     End Sub
 
 End Class

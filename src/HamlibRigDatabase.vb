@@ -27,13 +27,14 @@ Public Class HamlibRigDatabase
                 If line = "" Then Continue For
 
                 ' Lines whose first field is not an integer, such as headers, are skipped. Field
-                ' two becomes Manufacturer and all remaining fields are joined into Model.
+                ' two becomes Manufacturer; the fields up to the last three (version, status and
+                ' macro) are joined into Model.
                 Dim parts = line.Split({" "c, ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
                 If parts.Length >= 3 Then
                     Dim id As Integer
                     If Integer.TryParse(parts(0), id) Then
                         Dim mfg = parts(1)
-                        Dim model = String.Join(" ", parts.Skip(2))
+                        Dim model = String.Join(" ", parts.Skip(2).Take(parts.Length - 5))
                         rigs.Add(New RigDefinition With {
                             .RigId = id,
                             .Manufacturer = mfg,

@@ -27,7 +27,7 @@ Partial Public Class Settings
         lbCulture.Text = CultureInfo.CurrentCulture.TwoLetterISOLanguageName.ToUpper() & " | " & CultureInfo.CurrentCulture.DisplayName
 
         ' This must run before the company and device are restored, because it fills cboCompany.
-        ' If rigctl.exe is absent, the list stays as it was.
+        ' If rigctl is absent, LoadRigs says so and the list stays empty.
         LoadHamlibData()
 
         tbHAMQTHUSER.Text = My.Settings.myUserName
@@ -515,47 +515,8 @@ Partial Public Class Settings
     ' Hamlib
     '
     Public Sub LoadHamlibData()
-        ' rigctl.exe is expected under the application folder in hamlib\bin. Without it, rigs and
-        ' cboCompany are left untouched.
-        Dim rigctlPath = Path.Combine(Application.StartupPath, "hamlib", "bin", "rigctl.exe")
-        If Not File.Exists(rigctlPath) Then
-            Return
-        End If
-
-        Dim procInfo As New ProcessStartInfo() With {
-        .FileName = rigctlPath,
-        .Arguments = "-l",
-        .UseShellExecute = False,
-        .RedirectStandardOutput = True,
-        .CreateNoWindow = True
-    }
-
-        ' ReadToEnd must come before WaitForExit. If rigctl fills the redirected output pipe while
-        ' nothing reads it, it blocks and the wait never returns.
-        Using proc = Process.Start(procInfo)
-            Dim output = proc.StandardOutput.ReadToEnd()
-            proc.WaitForExit()
-
-            rigs.Clear()
-            For Each line In output.Split(New String() {vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
-                ' A line such as "1  Hamlib  Dummy ..." gives id 1, manufacturer "Hamlib" and
-                ' model "Dummy". Only the second and third tokens are kept. Lines whose first
-                ' token is not an integer, such as headers, are skipped.
-                Dim parts = line.Trim().Split(New Char() {" "c, ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
-                If parts.Length >= 3 Then
-                    Dim rigIdStr = parts(0)
-                    Dim rigIdInt As Integer = 0
-                    If Integer.TryParse(rigIdStr, rigIdInt) Then
-                        Dim model = parts(2)
-                        rigs.Add(New RigDefinition With {
-                        .RigId = CInt(parts(0)),
-                        .Manufacturer = parts(1),
-                        .Model = model
-                    })
-                    End If
-                End If
-            Next
-        End Using
+        ' Runs "rigctl -l" from the PATH (Hamlib's rig list).
+        rigs = HamlibRigDatabase.LoadRigs()
 
         ' Comboboxen füllen
         cboCompany.Items.Clear()

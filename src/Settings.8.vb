@@ -5,12 +5,6 @@ Imports Newtonsoft.Json.Converters
 Partial Public Class Settings
     Inherits Form
 
-    Public Class RigDefinition
-        Public Property RigId As Integer
-        Public Property Manufacturer As String
-        Public Property Model As String
-    End Class
-
     Private Class QACTestFunction
         Public Property ID As String            ' Die technische ID (z.B. "S-Schaltung")
         Public Property Aktiv As Boolean        ' Gibt an, ob die Funktion aktiv ist
@@ -544,11 +538,11 @@ Partial Public Class Settings
         lbl2ndF.Text = ""
         lbl3rdF.Text = ""
 
-        ' The text boxes use a comma decimal, while the settings hold the same values as Doubles:
-        ' 5.0, 2.5 and 2.5.
+        ' The text boxes show the values in the current culture, as the load does and the TBW
+        ' check reads them; the settings hold the same values as Doubles: 5.0, 2.5 and 2.5.
         tbTBWTimeMain.Text = "5"
-        tbTBWTime2.Text = "2,5"
-        tbTBWTime3.Text = "2,5"
+        tbTBWTime2.Text = 2.5.ToString()
+        tbTBWTime3.Text = 2.5.ToString()
         cbTBW.Checked = False
         My.Settings.myTBWMemoryMain = 0
         My.Settings.myTBWMemory2 = 0

@@ -40,6 +40,9 @@ Public Class Form1
         LoadCountries()
         If My.Settings.myMagnifier Then ToggleMagnifier()
         ConnectCat()
+        If My.Settings.myQACEnabled AndAlso My.Settings.myQACAnnounceStartup Then
+            SpeechManager.SpeakQAC("Q A C bereit. Steuerung Q schaltet den Q A C Modus ein.")
+        End If
     End Sub
 
     Private Sub Form1_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
@@ -94,6 +97,7 @@ Public Class Form1
             If (keyData And Keys.Shift) = Keys.Shift Then magnifier.ResizeBy(dx, dy) Else magnifier.MoveBy(dx, dy)
             Return True
         End If
+        If RunQACKey(keyData) Then Return True
         Select Case keyData
             Case Keys.F1
                 Tastenbeschreibungsmodus.IstAktiv = Not Tastenbeschreibungsmodus.IstAktiv

@@ -27,6 +27,7 @@ Public Class NavBar
         AddButton("Entf Löschen", Keys.Delete)
         AddButton("Strg+S Profil sichern", Keys.Control Or Keys.S)
         AddButton("Strg+R Profil wiederherstellen", Keys.Control Or Keys.R)
+        AddButton("Strg+Q QAC", Keys.Control Or Keys.Q)
     End Sub
 
     ''' <summary>

@@ -109,8 +109,7 @@ Partial Public Class Settings
         Dim functions = CreateQACTestFunctions()
         functions = LoadQACConfiguration(functions)
         allQACTestFunctions = functions
-        ' ToList gives the binding list its own copy of the list. Reordering rows changes
-        ' qacTestFunctions but not the order in allQACTestFunctions.
+        ' ToList gives the binding list its own copy of the list. MoveQACFunction reorders both.
         qacTestFunctions = New BindingList(Of QACTestFunction)(allQACTestFunctions.ToList())
 
         ' Clearing DataSource first forces a full rebind, even when the grid was already bound.
@@ -170,6 +169,10 @@ Partial Public Class Settings
         Try
             qacTestFunctions.RemoveAt(oldIndex)
             qacTestFunctions.Insert(newIndex, qacTestFunction)
+            ' The full list takes the same step next to the neighbour it passed, so that the
+            ' save, which writes the full list, keeps the new order also when a filter is set.
+            allQACTestFunctions.Remove(qacTestFunction)
+            allQACTestFunctions.Insert(allQACTestFunctions.IndexOf(qacTestFunctions(oldIndex)) + If(direction > 0, 1, 0), qacTestFunction)
         Finally
             ' This runs in Finally so events come back on and the grid is refreshed even if Insert
             ' throws.
@@ -214,6 +217,7 @@ Partial Public Class Settings
         functions.RemoveAt(oldIndex)
         functions.Insert(newIndex, qacTestFunction)
 
+        allQACTestFunctions = functions
         qacTestFunctions = New BindingList(Of QACTestFunction)(functions)
         SaveQACConfiguration()
 

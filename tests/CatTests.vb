@@ -9,10 +9,7 @@ Public Class CatTests
 
     Public Sub New(radio As RadioStandIn)
         Me.radio = radio
-        MySettings.Default.myCatEnabled = True
-        MySettings.Default.myComPort = radio.Port
-        MySettings.Default.myBaudrate = "38400"
-        MySettings.Default.myPollInterval = 200
+        radio.UseAsRadio(200)
         MySettings.Default.myTunerAlwaysOn = True
         MySettings.Default.myDNRAlwaysOn = True
     End Sub

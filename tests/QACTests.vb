@@ -6,14 +6,8 @@ Imports ZENLARA.My
 Public Class QACTests
     Implements IClassFixture(Of RadioStandIn), IDisposable
 
-    Private ReadOnly radio As RadioStandIn
-
     Public Sub New(radio As RadioStandIn)
-        Me.radio = radio
-        MySettings.Default.myCatEnabled = True
-        MySettings.Default.myComPort = radio.Port
-        MySettings.Default.myBaudrate = "38400"
-        MySettings.Default.myPollInterval = 1000
+        radio.UseAsRadio(1000)
         MySettings.Default.myQACEnabled = True
         MySettings.Default.myQACConfirmChanges = False
         MySettings.Default.myHelp = True

@@ -28,6 +28,14 @@ Public Class RadioStandIn
         Threading.Thread.Sleep(1000)
     End Sub
 
+    ''' <summary>Makes the program connect to the stand-in on its next start.</summary>
+    Public Sub UseAsRadio(pollInterval As Integer)
+        ZENLARA.My.MySettings.Default.myCatEnabled = True
+        ZENLARA.My.MySettings.Default.myComPort = Port
+        ZENLARA.My.MySettings.Default.myBaudrate = "38400"
+        ZENLARA.My.MySettings.Default.myPollInterval = pollInterval
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each p In {radio, socat}
             If Not p.HasExited Then p.Kill()

@@ -40,6 +40,7 @@ Public Class Form1
         LoadCountries()
         If My.Settings.myMagnifier Then ToggleMagnifier()
         ConnectCat()
+        StartDXClusters()
     End Sub
 
     Private Sub Form1_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
@@ -47,6 +48,7 @@ Public Class Form1
         StopTBW()
         tmrCAT.Stop()
         Cat.Disconnect()
+        StopDXClusters()
     End Sub
 
     ''' <summary>
@@ -98,6 +100,8 @@ Public Class Form1
             Case Keys.F1
                 Tastenbeschreibungsmodus.IstAktiv = Not Tastenbeschreibungsmodus.IstAktiv
                 SpeechManager.SpeakAlways("Tastenbeschreibung " & If(Tastenbeschreibungsmodus.IstAktiv, "ein", "aus"))
+            Case Keys.F5 : ToggleDXAnnouncement()
+            Case Keys.F6 : ToggleDXCluster()
             Case Keys.F7
                 AnnounceDistance()
             Case Keys.F8
@@ -317,13 +321,6 @@ Public Class Form1
             e.Graphics.DrawString(CStr(i + 1), pnlMap.Font, Brushes.Black, onMap(i).X + 5, onMap(i).Y - 5)
         Next
         e.Graphics.DrawString(CStr(pnlMap.Tag), pnlMap.Font, Brushes.Black, 2, h + 2)
-    End Sub
-
-    ' ******************** DX-Cluster ********************
-    Public Sub RefreshDXClusterGrid()
-    End Sub
-
-    Public Sub SetDXClusterEnabled(name As String, enabled As Boolean)
     End Sub
 
     ' ******************** Tri-Band-Watch ********************

@@ -20,6 +20,8 @@ Public Class NavBar
         Controls.Add(buttons)
         btnSettings = AddButton("F11 Einstellungen", Keys.F11)
         AddButton("F1 Tastenbeschreibung", Keys.F1)
+        AddButton("F5 DX-Ansage", Keys.F5)
+        AddButton("F6 DX-Cluster", Keys.F6)
         AddButton("F7 Ansage", Keys.F7)
         AddButton("F8 Lupe", Keys.F8)
         AddButton("F9 Sprachausgabe", Keys.F9)

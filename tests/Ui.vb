@@ -3,6 +3,22 @@ Imports System.Reflection
 Imports System.Threading
 
 ''' <summary>
+''' The "UI" collection: its tests share the program's windows and settings and run one after
+''' another. The DX cluster panel starts hidden for them, so no cluster node is dialled; the DX
+''' tests show it against the cluster stand-in.
+''' </summary>
+<CollectionDefinition("UI")>
+Public Class UiCollection
+    Implements ICollectionFixture(Of UiCollection.ClusterPanelHidden)
+
+    Public Class ClusterPanelHidden
+        Public Sub New()
+            ZENLARA.My.MySettings.Default.myDXClusterVisible = False
+        End Sub
+    End Class
+End Class
+
+''' <summary>
 ''' Drives the program's windows the way a user would: keys, message pumping, message boxes that
 ''' are answered and recorded, and the speech stand-in's output captured from standard output.
 ''' </summary>

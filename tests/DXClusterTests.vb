@@ -1,0 +1,190 @@
+Imports System.IO
+Imports System.Net
+Imports System.Reflection
+Imports ZENLARA.My
+
+''' <summary>Issue 6: the DX cluster panel against the cluster stand-in, DX alarms and their rules.</summary>
+<Collection("UI")>
+Public Class DXClusterTests
+    Implements IClassFixture(Of ClusterStandIn), IClassFixture(Of RadioStandIn), IDisposable
+
+    Private Const Spot20m = "DX de DL1ABC:     14025.0  EA8XYZ       CQ up 2                        1234Z"
+    Private Const Spot40m = "DX de W1AW:        7074.0  JA1ABC       FT8 -12 dB                     1236Z"
+    Private Const Spot15m = "DX de G4XYZ:      21295.0  VK2DEF       59 in UK                       1240Z"
+    Private Shared ReadOnly FilterBoxes As String() = {"160m", "80m", "60m", "40m", "30m", "20m", "17m", "15m", "12m", "10m", "6m", "4m", "2m", "70cm", "LF", "CW", "SSB", "DIGI"}
+    Private ReadOnly node As ClusterStandIn
+    Private ReadOnly radio As RadioStandIn
+    Private ReadOnly push As New HttpListener()
+    ' A call of its own for each test, so the stand-in's lines of one test are not taken for another's.
+    Private Shared count As Integer
+    Private ReadOnly myCall As String = $"DL{Threading.Interlocked.Increment(count)}DX"
+
+    ''' <summary>Only AR is switched on, at the stand-in; the panel is shown and every filter is open.</summary>
+    Public Sub New(node As ClusterStandIn, radio As RadioStandIn)
+        Me.node = node
+        Me.radio = radio
+        MySettings.Default.MyCall = myCall
+        For Each cluster In {"VE7CC", "DXSpider", "EA7JXH", "AR", "HamServe"}
+            MySettings.Default("myDXCluster" & cluster) = (cluster = "AR")
+        Next
+        Form1.DXClusterAddresses("AR") = ("127.0.0.1", node.Port)
+        MySettings.Default.myDXClusterAutoFallback = False
+        MySettings.Default.myDXClusterVisible = True
+        For Each box In FilterBoxes
+            MySettings.Default("myDX" & box) = True
+        Next
+        MySettings.Default.myDXShowUTC = True
+        MySettings.Default.myDXShowFlags = True
+        MySettings.Default.myDXAlarmEnabled = False
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ui.CloseAll()
+        MySettings.Default.myDXClusterVisible = False
+        MySettings.Default.myCatEnabled = False
+        If push.IsListening Then push.Close()
+    End Sub
+
+    Private Function StartLoggedIn() As Form1
+        Dim main = Ui.StartMainWindow()
+        Assert.True(node.Printed("login: " & myCall))
+        Ui.Pump(300)
+        Return main
+    End Function
+
+    ''' <summary>Listens on loopback as the push target; gives the first push's title and body.</summary>
+    Private Function ReceivePush() As Task(Of String)
+        Dim port = ClusterStandIn.FreePort()
+        push.Prefixes.Add($"http://127.0.0.1:{port}/")
+        push.Start()
+        MySettings.Default.myPushTarget = $"http://127.0.0.1:{port}/zenlara"
+        Return Task.Run(Function()
+                            Dim context = push.GetContext()
+                            Dim body = New StreamReader(context.Request.InputStream).ReadToEnd()
+                            context.Response.Close()
+                            Return context.Request.Headers("Title") & vbLf & body
+                        End Function)
+    End Function
+
+    <Fact>
+    Public Sub ConnectsTheClustersSwitchedOnCountsEachAndFollowsSettings()
+        MySettings.Default.myDXClusterDXSpider = True
+        Form1.DXClusterAddresses("DXSpider") = ("127.0.0.1", ClusterStandIn.FreePort())
+        Dim main = Ui.StartMainWindow()
+        Dim ar = main.DXClusters.Clusters("AR"), spider = main.DXClusters.Clusters("DXSpider")
+        Assert.True(Ui.WaitFor(Function() ar.Connected AndAlso spider.FailedConnections = 1))
+        Assert.True(node.Printed("login: " & myCall))
+        Assert.True(Ui.WaitFor(Function() main.lblDXStatus.Text = "AR: Gesendet: " & myCall))
+        Assert.Equal(0, main.DXClusters.Clusters("VE7CC").ConnectionAttempts)
+
+        Ui.Press(main, Keys.F11)
+        Dim settings = Ui.OpenForm(Of Settings)()
+        settings.cbAR.Checked = False
+        Assert.False(ar.Connected)
+        Assert.True(node.Printed($"[{myCall}] disconnected"))
+        settings.cbAR.Checked = True
+        Assert.True(Ui.WaitFor(Function() ar.Connected))
+        Assert.Equal({2, 2, 0}, {ar.ConnectionAttempts, ar.SuccessfulConnections, ar.FailedConnections})
+    End Sub
+
+    <Fact>
+    Public Sub AFailingClusterHandsOverToTheNextOneSwitchedOn()
+        MySettings.Default.myDXClusterAR = False
+        MySettings.Default.myDXClusterDXSpider = True
+        MySettings.Default.myDXClusterEA7JXH = True
+        Form1.DXClusterAddresses("DXSpider") = ("127.0.0.1", ClusterStandIn.FreePort())
+        Form1.DXClusterAddresses("EA7JXH") = ("127.0.0.1", ClusterStandIn.FreePort())
+        Dim main = Ui.StartMainWindow()
+        Dim spider = main.DXClusters.Clusters("DXSpider")
+        Assert.True(Ui.WaitFor(Function() spider.FailedConnections = 1 AndAlso main.DXClusters.Clusters("EA7JXH").FailedConnections = 1))
+
+        Form1.DXClusterAddresses("DXSpider") = ("127.0.0.1", node.Port)
+        MySettings.Default.myDXClusterAutoFallback = True
+        main.SetDXClusterEnabled("EA7JXH", True)
+        Assert.True(Ui.WaitFor(Function() spider.Connected))
+        Assert.Equal(2, main.DXClusters.Clusters("EA7JXH").FailedConnections)
+    End Sub
+
+    <Fact>
+    Public Sub SpotsFillTheGridThroughTheSettingsFilters()
+        Dim main = StartLoggedIn()
+        For Each spot In {Spot20m, Spot40m, Spot15m}
+            node.Send(spot)
+        Next
+        Assert.True(Ui.WaitFor(Function() main.dgvDXCluster.Rows.Count = 3))
+        Dim cells = Function(row As Integer) main.dgvDXCluster.Rows(row).Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value)).ToArray()
+        Assert.Equal({"12:40", "21295.0", "VK2DEF", "G4XYZ", "59 in UK", "15m", "SSB", "Australia"}, cells(0))
+        Assert.Equal({"40m", "DIGI", "Japan"}, cells(1).Skip(5))
+        Assert.Equal({"20m", "CW", "Canary Islands"}, cells(2).Skip(5))
+        Assert.Equal(3, main.DXClusters.Clusters("AR").TotalSpots)
+
+        Ui.Press(main, Keys.F11)
+        Dim settings = Ui.OpenForm(Of Settings)()
+        settings.chkDX40m.Checked = False
+        settings.chkDXSSB.Checked = False
+        settings.chkshowFlags.Checked = False
+        Assert.Equal("EA8XYZ", main.dgvDXCluster.Rows.Cast(Of DataGridViewRow)().Single().Cells("Call").Value)
+        Assert.False(main.dgvDXCluster.Columns("Country").Visible)
+        Assert.True(main.dgvDXCluster.Columns("Time").Visible)
+    End Sub
+
+    <Fact>
+    Public Sub F5AnnouncesEachNewSpotAndF6HidesThePanelAndDisconnects()
+        MySettings.Default.myHelp = True
+        Dim main = StartLoggedIn()
+        Ui.Press(main, Keys.F5)
+        Assert.Contains("DX-Ansage ein", Ui.Spoken())
+        node.Send(Spot40m)
+        Assert.True(Ui.WaitFor(Function() main.dgvDXCluster.Rows.Count = 1))
+        Assert.Contains("DX JA1ABC, 7074.0, 40m DIGI", Ui.Spoken())
+
+        Ui.Press(main, Keys.F6)
+        Assert.Contains("DX-Cluster aus", Ui.Spoken())
+        Assert.False(main.pnlDXCluster.Visible)
+        Assert.False(MySettings.Default.myDXClusterVisible)
+        Assert.True(node.Printed($"[{myCall}] disconnected"))
+        Ui.Press(main, Keys.F6)
+        Assert.True(main.pnlDXCluster.Visible)
+        Assert.True(node.Printed("login: " & myCall))
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickOnASpotTunesVfoA()
+        MySettings.Default.myDXAutoTuneEnabled = True
+        MySettings.Default.myCatEnabled = True
+        MySettings.Default.myComPort = radio.Port
+        MySettings.Default.myBaudrate = "38400"
+        Dim main = StartLoggedIn()
+        node.Send(Spot40m)
+        Assert.True(Ui.WaitFor(Function() main.dgvDXCluster.Rows.Count = 1))
+        GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).
+            Invoke(main.dgvDXCluster, {New DataGridViewCellEventArgs(2, 0)})
+        Assert.True(Ui.WaitFor(Function() main.AktuelleFrequenz = 7074000))
+    End Sub
+
+    <Fact>
+    Public Sub AMatchingSpotRaisesTheAlarmsOnceWithinTheCancelTime()
+        MySettings.Default.myDXAlarmEnabled = True
+        MySettings.Default.myDXSignalSound = True
+        MySettings.Default.myDXMessageBox = True
+        MySettings.Default.myDXVoiceMessage = True
+        MySettings.Default.myDXPushToPhone = True
+        MySettings.Default.myDXAlarmOnlyIfClusterHidden = False
+        MySettings.Default.myDXCancelDoubleAlert = 15
+        MySettings.Default.myDXAlarmRules = "[{""Active"":true,""AlertType"":""Country / DXCC"",""SearchValue"":""Canary Islands"",""Band"":""20m"",""Mode"":""CW""}," &
+                                            "{""Active"":false,""AlertType"":""Callsign"",""SearchValue"":""VK2DEF"",""Band"":""All"",""Mode"":""All""}]"
+        Dim pushed = ReceivePush()
+        Dim main = StartLoggedIn()
+        Ui.Messages.Clear()
+        Ui.Spoken()
+        For Each spot In {Spot15m, Spot20m, Spot20m.Replace("14025.0", "14030.0")}
+            node.Send(spot)
+        Next
+        Assert.True(Ui.WaitFor(Function() main.dgvDXCluster.Rows.Count = 3))
+        Dim alarm = "DX-Alarm: EA8XYZ auf 20m CW, 14025.0 kHz, Canary Islands"
+        Assert.Equal({alarm}, Ui.Messages)
+        Assert.Contains(alarm, Ui.Spoken())
+        Assert.True(Ui.WaitFor(Function() pushed.IsCompleted))
+        Assert.StartsWith("EA8XYZ" & vbLf & "20m • CW" & vbCrLf & "14.025 MHz", pushed.Result)
+    End Sub
+End Class

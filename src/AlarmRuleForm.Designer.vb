@@ -98,7 +98,6 @@ Partial Class AlarmRuleForm
         ' 
         ' btnOK
         ' 
-        btnOK.DialogResult = DialogResult.OK
         btnOK.Location = New Point(3, 3)
         btnOK.Name = "btnOK"
         btnOK.Size = New Size(113, 25)

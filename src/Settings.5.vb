@@ -8,6 +8,8 @@ Partial Public Class Settings
 
         isLoading = True
         LoadDXClusterSettings()
+        ' Fills the alarm and push controls also when no DX box changed above.
+        DXSettingsChanged(Nothing, EventArgs.Empty)
         isLoading = False
 
         cbShowNavBar.Checked = My.Settings.myNavBarVisible

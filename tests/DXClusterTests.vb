@@ -187,4 +187,71 @@ Public Class DXClusterTests
         Assert.True(Ui.WaitFor(Function() pushed.IsCompleted))
         Assert.StartsWith("EA8XYZ" & vbLf & "20m • CW" & vbCrLf & "14.025 MHz", pushed.Result)
     End Sub
+
+    <Fact>
+    Public Sub AlarmRulesAreMadeChangedAndDeletedThroughTheRuleForm()
+        MySettings.Default.myDXAlarmRules = "[]"
+        MySettings.Default.myDXClusterVisible = False
+        Dim main = Ui.StartMainWindow()
+        Ui.Press(main, Keys.F11)
+        Dim settings = Ui.OpenForm(Of Settings)()
+        Dim refusedAndStayedOpen = False
+        Ui.OnDialog = Sub(dialog)
+                          Dim ruleForm = TryCast(dialog, AlarmRuleForm)
+                          If ruleForm Is Nothing Then
+                              DirectCast(dialog, DXCCSelector).lbDXCC.SelectedItem = "Canary Islands"
+                              DirectCast(dialog, DXCCSelector).btnOK.PerformClick()
+                              Return
+                          End If
+                          dialog.BeginInvoke(New Action(Sub()
+                                                            If ruleForm.tbAlarmValue.Text = "" Then
+                                                                ruleForm.btnOK.PerformClick()
+                                                                refusedAndStayedOpen = ruleForm.DialogResult = DialogResult.None
+                                                                ruleForm.tbAlarmValue.Text = "ea8xyz"
+                                                            Else
+                                                                ruleForm.cmbAlarmType.Text = "Country / DXCC"
+                                                                ruleForm.cmbAlarmBand.Text = "20m"
+                                                            End If
+                                                            ruleForm.btnOK.PerformClick()
+                                                        End Sub))
+                      End Sub
+        Ui.Messages.Clear()
+        Ui.Click(settings.btnNew)
+        Assert.True(refusedAndStayedOpen)
+        Assert.Contains("Please enter a search value.", Ui.Messages)
+        Assert.Equal("[{""Active"":true,""AlertType"":""Callsign"",""SearchValue"":""EA8XYZ"",""Band"":""All"",""Mode"":""All""}]", MySettings.Default.myDXAlarmRules)
+
+        settings.dgvDXAlert.Rows(0).Selected = True
+        Ui.Click(settings.btnChange)
+        Assert.Equal("[{""Active"":true,""AlertType"":""Country / DXCC"",""SearchValue"":""Canary Islands"",""Band"":""20m"",""Mode"":""All""}]", MySettings.Default.myDXAlarmRules)
+
+        Ui.MessageBoxAnswer = DialogResult.Yes
+        Ui.Click(settings.btnDelete)
+        Ui.MessageBoxAnswer = DialogResult.OK
+        Assert.Equal("[]", MySettings.Default.myDXAlarmRules)
+    End Sub
+
+    <Fact>
+    Public Sub SettingsShowTheStoredAlarmOptionsAndTestPushReachesTheTarget()
+        MySettings.Default.myDXClusterVisible = False
+        ' No DX box changes when the Settings window loads.
+        For Each box In FilterBoxes.Concat({"ClusterAR", "ShowFlags", "AutoTuneEnabled"})
+            MySettings.Default("myDX" & box) = False
+        Next
+        MySettings.Default.myDXMessageBox = True
+        Dim pushed = ReceivePush()
+        Dim target = MySettings.Default.myPushTarget
+        Dim main = Ui.StartMainWindow()
+        Ui.Press(main, Keys.F11)
+        Dim settings = Ui.OpenForm(Of Settings)()
+        Assert.Equal(target, settings.tbPushTarget.Text)
+        Assert.True(settings.chkDXMessageBox.Checked)
+        Assert.True(MySettings.Default.myDXMessageBox)
+
+        Ui.Messages.Clear()
+        Ui.Click(settings.btnTestPush)
+        Assert.True(Ui.WaitFor(Function() pushed.IsCompleted))
+        Assert.StartsWith("HV1PIUS" & vbLf & "10 m • SSB", pushed.Result)
+        Assert.True(Ui.WaitFor(Function() Ui.Messages.Contains("DX-Push wurde gesendet.")))
+    End Sub
 End Class

@@ -40,6 +40,7 @@ Public Class Form1
         LoadCountries()
         If My.Settings.myMagnifier Then ToggleMagnifier()
         ConnectCat()
+        StartDXClusters()
         If My.Settings.myQACEnabled AndAlso My.Settings.myQACAnnounceStartup Then
             SpeechManager.SpeakQAC("Q A C bereit. Steuerung Q schaltet den Q A C Modus ein.")
         End If
@@ -50,6 +51,7 @@ Public Class Form1
         StopTBW()
         tmrCAT.Stop()
         Cat.Disconnect()
+        StopDXClusters()
     End Sub
 
     ''' <summary>
@@ -102,6 +104,8 @@ Public Class Form1
             Case Keys.F1
                 Tastenbeschreibungsmodus.IstAktiv = Not Tastenbeschreibungsmodus.IstAktiv
                 SpeechManager.SpeakAlways("Tastenbeschreibung " & If(Tastenbeschreibungsmodus.IstAktiv, "ein", "aus"))
+            Case Keys.F5 : ToggleDXAnnouncement()
+            Case Keys.F6 : ToggleDXCluster()
             Case Keys.F7
                 AnnounceDistance()
             Case Keys.F8
@@ -274,12 +278,20 @@ Public Class Form1
     End Function
 
     ' ******************** Länderliste ********************
+    ''' <summary>
+    ''' Fills the country list and the prefixes by which DX spots are given their country.
+    ''' </summary>
     Private Sub LoadCountries()
         cbxCountries.Items.Clear()
+        dxPrefixes.Clear()
         If Not IO.File.Exists(countryFile) Then Return
         For Each line In IO.File.ReadAllLines(countryFile, System.Text.Encoding.UTF8)
             Dim parts = line.Split("|"c)
-            If parts.Length >= 2 AndAlso parts(0).Trim() <> "" Then cbxCountries.Items.Add(parts(0).Trim())
+            If parts.Length < 2 OrElse parts(0).Trim() = "" Then Continue For
+            cbxCountries.Items.Add(parts(0).Trim())
+            For Each prefix In parts(1).Split(","c).Select(Function(p) p.Trim()).Where(Function(p) p <> "")
+                dxPrefixes(prefix) = parts(0).Trim()
+            Next
         Next
     End Sub
 
@@ -321,13 +333,6 @@ Public Class Form1
             e.Graphics.DrawString(CStr(i + 1), pnlMap.Font, Brushes.Black, onMap(i).X + 5, onMap(i).Y - 5)
         Next
         e.Graphics.DrawString(CStr(pnlMap.Tag), pnlMap.Font, Brushes.Black, 2, h + 2)
-    End Sub
-
-    ' ******************** DX-Cluster ********************
-    Public Sub RefreshDXClusterGrid()
-    End Sub
-
-    Public Sub SetDXClusterEnabled(name As String, enabled As Boolean)
     End Sub
 
     ' ******************** Tri-Band-Watch ********************

@@ -73,12 +73,10 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub Form1_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
-        If RunKey(e.KeyData) Then
-            e.Handled = True
-            e.SuppressKeyPress = True
-        End If
-    End Sub
+    ' Runs before the focused box's dialog keys, which would take the arrows also with Alt held.
+    Protected Overrides Function ProcessCmdKey(ByRef msg As Message, keyData As Keys) As Boolean
+        Return RunKey(keyData) OrElse MyBase.ProcessCmdKey(msg, keyData)
+    End Function
 
     ''' <summary>
     ''' Runs the job of a main-window key (also for the NavBar's buttons). While the key
@@ -232,6 +230,7 @@ Public Class Form1
             If magnifier IsNot Nothing Then magnifier.Dispose()
             magnifier = New MagnifierForm()
             magnifier.Show()
+            Focus()
             SpeechManager.Speak("Lupe ein")
         End If
     End Sub

@@ -39,7 +39,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub F8OpensTheMagnifierWhichMovesZoomsAndKeepsItsPlace()
+    Public Sub F8OpensTheMagnifierWhichMovesZoomsAndKeepsItsPlaceWhateverBoxHasFocus()
         MySettings.Default.myMagnifier = False
         MySettings.Default.MagnifierWidth = 300
         MySettings.Default.MagnifierHeight = 200
@@ -47,8 +47,10 @@ Public Class MainWindowTests
         MySettings.Default.MagnifierTop = 200
         MySettings.Default.MagnifierZoom = 2
         Dim main = Ui.StartMainWindow()
+        main.tbCall.Focus()
         Ui.Press(main, Keys.F8)
         Assert.True(Ui.OpenForm(Of MagnifierForm)().Visible)
+        Assert.True(main.tbCall.Focused)
         Ui.Press(main, Keys.Alt Or Keys.Right)
         Ui.Press(main, Keys.Alt Or Keys.Shift Or Keys.Down)
         Ui.Press(main, Keys.Control Or Keys.F8)

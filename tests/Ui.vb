@@ -48,9 +48,20 @@ Friend Module Ui
         Pump()
     End Sub
 
+    '''<summary>
+    ''' A key pressed in target's focused control, in the order of Mono's message loop: command
+    ''' keys, then dialog keys unless the control takes the key, then KeyDown (KeyPreview).
+    '''</summary>
     Public Sub Press(target As Control, key As Keys)
-        Dim onKeyDown = GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic)
-        onKeyDown.Invoke(target, {New KeyEventArgs(key)})
+        Dim focused = target
+        While TypeOf focused Is ContainerControl AndAlso DirectCast(focused, ContainerControl).ActiveControl IsNot Nothing
+            focused = DirectCast(focused, ContainerControl).ActiveControl
+        End While
+        Dim run = Function(name As String, args As Object()) CBool(GetType(Control).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(focused, args))
+        Dim msg = Message.Create(focused.Handle, &H100, New IntPtr(key And Keys.KeyCode), IntPtr.Zero)
+        If Not run("ProcessCmdKey", {msg, key}) AndAlso (run("IsInputKey", {key}) OrElse Not run("ProcessDialogKey", {key})) Then
+            GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, {New KeyEventArgs(key)})
+        End If
         Pump()
     End Sub
 

@@ -8,7 +8,7 @@ Partial Public Class Form1
     Private qacActive As Boolean
     Private qacNames As New List(Of String)
     Private qacIndex As Integer
-    Private qacBandIndex As Integer
+    Private qacCancelled As Boolean
 
     ''' <summary>
     ''' How one QAC function is read (the value as spoken, Nothing when there is none), changed by
@@ -24,6 +24,8 @@ Partial Public Class Form1
     Private ReadOnly qacModes As String() = {"LSB", "USB", "CW-USB", "FM", "AM", "RTTY-LSB", "CW-LSB", "DATA-LSB",
                                              "RTTY-USB", "DATA-FM", "FM-N", "DATA-USB", "AM-N", "C4FM"}
     Private ReadOnly qacBandCodes As String() = {"00", "01", "02", "03", "04", "05", "06", "07", "08", "09", "10", "15", "16"}
+    ' The bands of these codes, in the same order.
+    Private ReadOnly qacBandNames As String() = {"160m", "80m", "60m", "40m", "30m", "20m", "17m", "15m", "12m", "10m", "6m", "2m", "70cm"}
     Private ReadOnly qacFilterWidths As Integer() = {200, 400, 600, 850, 1100, 1350, 1500, 1650, 1800, 1950, 2100,
                                                      2200, 2300, 2400, 2500, 2600, 2700, 2800, 2900, 3000, 3200}
 
@@ -53,7 +55,7 @@ Partial Public Class Form1
     End Function
 
     Private Sub ToggleQAC()
-        If Not My.Settings.myQACEnabled Then
+        If Not qacActive AndAlso Not My.Settings.myQACEnabled Then
             SpeechManager.SpeakQAC("QAC ist in den Einstellungen ausgeschaltet.")
             Return
         End If
@@ -133,9 +135,10 @@ Partial Public Class Form1
         End If
         If My.Settings.myQACConfirmChanges AndAlso
            MessageBox.Show($"{name} ändern?", "QAC", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Return
+        qacCancelled = False
         If change() Then
             If f.Read Is Nothing Then SpeechManager.SpeakQACValue(name, "ausgeführt") Else SpeakQACFunction()
-        Else
+        ElseIf Not qacCancelled Then
             SpeechManager.SpeakQACValue(name, "abgelehnt")
         End If
     End Sub
@@ -224,11 +227,12 @@ Partial Public Class Form1
                 Return New QACFunction With {.Read = Function() MHz(c.GetVFOBFrequency()),
                     .Press = Function() c.SetVFOBFrequency(AskHz(name, c.GetVFOBFrequency()))}
             Case "Band"
-                ' No band query exists: the band is told from the frequency, Up/Down step the codes.
+                ' No band query exists: the band is told from the frequency, Up/Down go to the code
+                ' of the next or previous band.
                 Return New QACFunction With {.Read = Function() BandFromFrequency(c.GetFrequency()),
                     .Change = Function(direction)
-                                  qacBandIndex = (qacBandIndex + direction + qacBandCodes.Length) Mod qacBandCodes.Length
-                                  Return c.SetBand(qacBandCodes(qacBandIndex))
+                                  Dim index = (Array.IndexOf(qacBandNames, BandFromFrequency(c.GetFrequency())) + direction + qacBandCodes.Length) Mod qacBandCodes.Length
+                                  Return c.SetBand(qacBandCodes(index))
                               End Function}
             Case "Betriebsart"
                 Return New QACFunction With {.Read = Function() If(c.GetMode() = "", Nothing, c.GetMode()),
@@ -295,10 +299,7 @@ Partial Public Class Form1
             Case "Break-In" : Return Toggle(AddressOf c.GetBreakInState, AddressOf c.SetBreakIn)
             Case "Full Break-In (QSK)" : Return Toggle(AddressOf c.GetFullBreakInState, AddressOf c.SetFullBreakIn)
             Case "CW Speed" : Return Numeric(AddressOf c.GetCWSpeed, AddressOf c.SetCWSpeed, 1, " WPM")
-            Case "CW Pitch"
-                ' The getter gives the code 0..75 for 300..1050 Hz, the setter takes Hz.
-                Return New QACFunction With {.Read = Function() If(c.GetCWPitch() < 0, Nothing, (300 + c.GetCWPitch() * 10) & " Hz"),
-                    .Change = Function(direction) c.GetCWPitch() >= 0 AndAlso c.SetCWPitch(300 + (c.GetCWPitch() + direction) * 10)}
+            Case "CW Pitch" : Return Numeric(AddressOf c.GetCWPitch, AddressOf c.SetCWPitch, 10, " Hz")
             Case "Keyer" : Return Toggle(AddressOf c.GetKeyerState, AddressOf c.SetKeyer)
             Case "Keyer Mode" : Return Options(AddressOf c.GetKeyerMode, AddressOf c.SetKeyerMode, 6)
             Case "Kurz-Lang-Belegung" : Return Options(AddressOf c.GetShortLongAssignment, AddressOf c.SetShortLongAssignment, 2)
@@ -313,7 +314,9 @@ Partial Public Class Form1
                 Return New QACFunction With {.Read = Function() c.GetCWKeyerMemoryText(number),
                     .Press = Function()
                                  Using editor As New CWMemoryEditor With {.MemoryNumber = number, .OriginalText = c.GetCWKeyerMemoryText(number)}
-                                     Return editor.ShowDialog(Me) = DialogResult.OK AndAlso c.SetCWKeyerMemoryText(number, editor.ResultText)
+                                     ' A cancel sends nothing; the editor says so itself.
+                                     qacCancelled = editor.ShowDialog(Me) <> DialogResult.OK
+                                     Return Not qacCancelled AndAlso c.SetCWKeyerMemoryText(number, editor.ResultText)
                                  End Using
                              End Function}
             Case "Name des Speicherkanals" : Return Info(Function() c.GetMemoryChannelName(c.GetMemoryChannel()))

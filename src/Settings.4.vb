@@ -219,6 +219,7 @@ Partial Public Class Settings
 
         allQACTestFunctions = functions
         qacTestFunctions = New BindingList(Of QACTestFunction)(functions)
+        ApplyQACFilter()
         SaveQACConfiguration()
 
         Return True

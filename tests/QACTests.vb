@@ -50,6 +50,7 @@ Public Class QACTests
         Assert.Contains("Q A C bereit", Ui.Spoken())
         Ui.Press(main, Keys.Control Or Keys.Q)
         Assert.Contains("QAC Modus ein", Ui.Spoken())
+        MySettings.Default.myQACEnabled = False
         Ui.Press(main, Keys.Control Or Keys.Q)
         Assert.Contains("QAC Modus aus", Ui.Spoken())
     End Sub
@@ -72,7 +73,7 @@ Public Class QACTests
 
     <Fact>
     Public Sub UpDownAndSpaceChangeTheRadioAndSpeakTheValueReadBack()
-        QACOrder("AF_GAIN", "MODE", "ATT", "VFO_SWAP", "INFO_BAND")
+        QACOrder("AF_GAIN", "MODE", "ATT", "VFO_SWAP", "INFO_BAND", "CW_PITCH", "BAND")
         Dim main = StartInQAC()
         main.Cat.SetAFGain(128)
         Ui.Press(main, Keys.Up)
@@ -93,6 +94,18 @@ Public Class QACTests
         Ui.Spoken()
         Ui.Press(main, Keys.Right)
         Assert.Contains("Aktuelles Band 20m", Ui.Spoken())
+        main.Cat.SetCWPitch(700)
+        Ui.Press(main, Keys.Right)
+        Assert.Contains("CW Pitch 700 Hz", Ui.Spoken())
+        Ui.Press(main, Keys.Up)
+        Assert.Equal(710, main.Cat.GetCWPitch())
+        Assert.Contains("710 Hz", Ui.Spoken())
+        Ui.Press(main, Keys.Right)
+        Ui.Press(main, Keys.Up)
+        Assert.Equal("17m", Form1.BandFromFrequency(main.Cat.GetFrequency()))
+        Ui.Press(main, Keys.Down)
+        Ui.Press(main, Keys.Down)
+        Assert.Equal("30m", Form1.BandFromFrequency(main.Cat.GetFrequency()))
     End Sub
 
     <Fact>
@@ -134,11 +147,13 @@ Public Class QACTests
         Assert.False(main.IsTBWRunning)
         Ui.Press(main, Keys.F11)
 
+        Dim editors = 0
         Ui.OnDialog = Sub(dialog)
                           Dim editor = TryCast(dialog, CWMemoryEditor)
                           If editor IsNot Nothing Then
+                              editors += 1
                               editor.tbCWText.Text = "cq de dl1tst"
-                              editor.BeginInvoke(Sub() Ui.Press(editor.tbCWText, Keys.Enter))
+                              editor.BeginInvoke(Sub() Ui.Press(editor.tbCWText, If(editors = 1, Keys.Escape, Keys.Enter)))
                           Else
                               Dim input = dialog.Controls.OfType(Of TextBox)().FirstOrDefault()
                               If input IsNot Nothing Then input.Text = "7030000"
@@ -147,6 +162,9 @@ Public Class QACTests
                           End If
                       End Sub
         Ui.Press(main, Keys.Right)
+        Ui.Spoken()
+        Ui.Press(main, Keys.Space)
+        Assert.DoesNotContain("abgelehnt", Ui.Spoken())
         Ui.Press(main, Keys.Space)
         Assert.Equal("CQ DE DL1TST", main.Cat.GetCWKeyerMemoryText(2))
         Ui.Press(main, Keys.Right)
@@ -173,7 +191,10 @@ Public Class QACTests
         Ui.Press(main, Keys.Right)
         Assert.Contains("Betriebsart", Ui.Spoken())
 
+        Ui.Press(main, Keys.F11)
         Ui.Press(main, Keys.Control Or Keys.Down)
+        Assert.Equal("Betriebsart", Ui.OpenForm(Of Settings)().dgvQACFunctions.Rows(2).Cells("colQACFunktion").Value)
+        Ui.Press(main, Keys.F11)
         Ui.Press(main, Keys.Control Or Keys.Q)
         Ui.Press(main, Keys.Control Or Keys.Q)
         Ui.Press(main, Keys.Right)

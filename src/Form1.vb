@@ -156,6 +156,7 @@ Public Class Form1
         End If
         settingsWindow = New Settings()
         settingsWindow.Show(Me)
+        ShowDXClusterStates()
     End Sub
 
     Private Sub settingsWindow_CatSettingsChanged(sender As Object, e As EventArgs) Handles settingsWindow.CatSettingsChanged

@@ -33,6 +33,8 @@ Partial Public Class Settings
     ''' </summary>
     Private Sub Settings_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         SaveCurrentSettings()
+        ' Closing does not leave the focused box, so the minutes and push target typed last are stored here.
+        SaveDXAlarmSettings()
     End Sub
 
 

@@ -494,7 +494,7 @@ Partial Public Class Settings
         End Using
     End Sub
 
-    Private Sub tbPushTarget_Leave(sender As Object, e As EventArgs) Handles tbPushTarget.Leave
+    Private Sub tbPushTarget_Leave(sender As Object, e As EventArgs) Handles tbPushTarget.Leave, tbDXCancelDoulbleAlert.Leave
         ' While loading fills the controls, leaving the box must not save half-loaded settings.
         If isVisualLoading Then Exit Sub
         SaveDXAlarmSettings()

@@ -427,6 +427,14 @@ Partial Public Class Settings
     Private Sub tbarVolume_ValueChanged(sender As Object, e As EventArgs) Handles tbarVolume.ValueChanged
         lbVolume.Text = "Volume: " & tbarVolume.Value.ToString()
     End Sub
+    ''' <summary>
+    ''' Colours each cluster's state dot on the DX-Cluster tab: green while connected, red when not.
+    ''' </summary>
+    Public Sub ShowDXClusterStates(clusters As DXClusterManager)
+        For Each dot In {(lblVE7CCState, "VE7CC"), (lblDXSpiderState, "DXSpider"), (lblEA7JXHState, "EA7JXH"), (lblARState, "AR"), (lblHamServeState, "HamServe")}
+            dot.Item1.ForeColor = If(clusters.Clusters(dot.Item2).Connected, Color.Green, Color.Red)
+        Next
+    End Sub
     ' ******************** DX-Cluster-Funktionen - ENDE ********************
     Private Sub DXSettingsChanged(sender As Object, e As EventArgs) Handles _
     chkDX70cm.CheckedChanged, chkDX2m.CheckedChanged, chkDX4m.CheckedChanged, chkDX6m.CheckedChanged,

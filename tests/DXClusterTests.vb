@@ -78,11 +78,14 @@ Public Class DXClusterTests
 
         Ui.Press(main, Keys.F11)
         Dim settings = Ui.OpenForm(Of Settings)()
+        Assert.Equal({Color.Green, Color.Red, Color.Red}, {settings.lblARState.ForeColor, settings.lblDXSpiderState.ForeColor, settings.lblVE7CCState.ForeColor})
         settings.cbAR.Checked = False
         Assert.False(ar.Connected)
+        Assert.Equal(Color.Red, settings.lblARState.ForeColor)
         Assert.True(node.Printed($"[{myCall}] disconnected"))
         settings.cbAR.Checked = True
         Assert.True(Ui.WaitFor(Function() ar.Connected))
+        Assert.Equal(Color.Green, settings.lblARState.ForeColor)
         Assert.Equal({2, 2, 0}, {ar.ConnectionAttempts, ar.SuccessfulConnections, ar.FailedConnections})
         Assert.True(Ui.WaitFor(Function() main.lblDXStatus.Text.StartsWith("AR: ")))
     End Sub
@@ -170,11 +173,24 @@ Public Class DXClusterTests
         MySettings.Default.myDXVoiceMessage = True
         MySettings.Default.myDXPushToPhone = True
         MySettings.Default.myDXAlarmOnlyIfClusterHidden = False
-        MySettings.Default.myDXCancelDoubleAlert = 15
+        MySettings.Default.myDXCancelDoubleAlert = 0
         MySettings.Default.myDXAlarmRules = "[{""Active"":true,""AlertType"":""Country / DXCC"",""SearchValue"":""Canary Islands"",""Band"":""20m"",""Mode"":""CW""}," &
                                             "{""Active"":false,""AlertType"":""Callsign"",""SearchValue"":""VK2DEF"",""Band"":""All"",""Mode"":""All""}]"
         Dim pushed = ReceivePush()
         Dim main = StartLoggedIn()
+        ' The minutes are kept when their box is left, also over closing and reopening Settings.
+        Ui.Press(main, Keys.F11)
+        Dim settings = Ui.OpenForm(Of Settings)()
+        settings.TabControl1.SelectedTab = settings.DXAlert
+        settings.tbDXCancelDoulbleAlert.Focus()
+        settings.tbDXCancelDoulbleAlert.Text = "20"
+        Ui.Press(settings, Keys.Tab)
+        Assert.Equal(20, MySettings.Default.myDXCancelDoubleAlert)
+        settings.tbDXCancelDoulbleAlert.Text = "15"
+        Ui.Press(settings, Keys.F11)
+        Ui.Press(main, Keys.F11)
+        Assert.Equal("15", Ui.OpenForm(Of Settings)().tbDXCancelDoulbleAlert.Text)
+        Ui.Press(main, Keys.F11)
         Ui.Messages.Clear()
         Ui.Spoken()
         For Each spot In {Spot15m, Spot20m, Spot20m.Replace("14025.0", "14030.0")}

@@ -74,7 +74,7 @@ Partial Public Class Form1
     ''' Runs a call on the open Settings window, or on a Settings instance that is not shown.
     ''' </summary>
     Private Function WithSettings(Of T)(call_ As Func(Of Settings, T)) As T
-        If settingsWindow IsNot Nothing AndAlso Not settingsWindow.IsDisposed Then Return call_(settingsWindow)
+        If OpenSettings IsNot Nothing Then Return call_(OpenSettings)
         Using hidden As New Settings()
             Return call_(hidden)
         End Using
@@ -92,10 +92,10 @@ Partial Public Class Form1
 
     Private Sub StepQAC(direction As Integer)
         If qacNames.Count = 0 Then Return
-        If settingsWindow IsNot Nothing AndAlso Not settingsWindow.IsDisposed Then ReloadQACNames()
+        If OpenSettings IsNot Nothing Then ReloadQACNames()
         qacIndex = (qacIndex + direction + qacNames.Count) Mod qacNames.Count
         SpeakQACFunction()
-        If settingsWindow IsNot Nothing AndAlso Not settingsWindow.IsDisposed Then settingsWindow.HighlightQACFunction(qacNames(qacIndex))
+        OpenSettings?.HighlightQACFunction(qacNames(qacIndex))
     End Sub
 
     Private Sub SpeakQACFunction()
@@ -217,7 +217,7 @@ Partial Public Class Form1
                     .Read = Function() If(IsTBWRunning, "ein", "aus"),
                     .Press = Function()
                                  If IsTBWRunning Then StopTBW() Else StartTBW()
-                                 If settingsWindow IsNot Nothing AndAlso Not settingsWindow.IsDisposed Then settingsWindow.SetTBWCheckBoxState(IsTBWRunning)
+                                 OpenSettings?.SetTBWCheckBoxState(IsTBWRunning)
                                  Return True
                              End Function}
             Case "Frequenzeingabe VFO A"

@@ -126,12 +126,7 @@ Partial Public Class Form1
         If name = "VE7CC" Then ve7cc.Disconnect() Else dxClients(name).Disconnect()
         dxConnecting.Remove(name)
         DXClusters.Clusters(name).Connected = False
-        ShowDXClusterStates()
-    End Sub
-
-    ''' <summary>Shows each cluster's state on the open Settings window.</summary>
-    Private Sub ShowDXClusterStates()
-        If settingsWindow IsNot Nothing AndAlso Not settingsWindow.IsDisposed Then settingsWindow.ShowDXClusterStates(DXClusters)
+        OpenSettings?.ShowDXClusterStates(DXClusters)
     End Sub
 
     Private Sub ve7cc_StatusChanged(text As String) Handles ve7cc.StatusChanged
@@ -180,7 +175,7 @@ Partial Public Class Form1
                 End If
             End If
         End If
-        ShowDXClusterStates()
+        OpenSettings?.ShowDXClusterStates(DXClusters)
     End Sub
 
     ''' <summary>

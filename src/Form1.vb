@@ -21,6 +21,13 @@ Public Class Form1
     Public LastBearing As String = ""
 
     Private WithEvents settingsWindow As Settings
+
+    ''' <summary>The Settings window while it is open, else Nothing.</summary>
+    Private ReadOnly Property OpenSettings As Settings
+        Get
+            Return If(settingsWindow IsNot Nothing AndAlso Not settingsWindow.IsDisposed, settingsWindow, Nothing)
+        End Get
+    End Property
     Private WithEvents tmrTBW As New Timer()
     Private tbwChannels As New List(Of KeyValuePair(Of Integer, Double))
     Private tbwIndex As Integer
@@ -150,13 +157,13 @@ Public Class Form1
     ''' Opens the Settings window, or closes it when it is already open (it saves on closing).
     ''' </summary>
     Public Sub ToggleSettings()
-        If settingsWindow IsNot Nothing AndAlso Not settingsWindow.IsDisposed Then
+        If OpenSettings IsNot Nothing Then
             settingsWindow.Close()
             Return
         End If
         settingsWindow = New Settings()
         settingsWindow.Show(Me)
-        ShowDXClusterStates()
+        settingsWindow.ShowDXClusterStates(DXClusters)
     End Sub
 
     Private Sub settingsWindow_CatSettingsChanged(sender As Object, e As EventArgs) Handles settingsWindow.CatSettingsChanged

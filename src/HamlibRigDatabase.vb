@@ -19,6 +19,7 @@ Public Class HamlibRigDatabase
             ' block the child process.
             Dim output = p.StandardOutput.ReadToEnd()
             p.WaitForExit()
+            p.Dispose()
 
             Dim lines = output.Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries)
 

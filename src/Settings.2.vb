@@ -38,6 +38,10 @@ Partial Public Class Settings
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
+            If disposing Then
+                StandardFont.Dispose()
+                BoldFont.Dispose()
+            End If
         Finally
             ' Runs in Finally so the base form still releases its resources even when disposing
             ' the components throws.

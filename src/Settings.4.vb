@@ -213,6 +213,12 @@ Partial Public Class Settings
             Return False
         End If
 
+        ' The "TBW" entry stays pinned in first place, as in MoveQACFunction.
+        If String.Equals(functions(oldIndex)?.ID, "TBW", StringComparison.OrdinalIgnoreCase) OrElse
+           (newIndex = 0 AndAlso String.Equals(functions(0)?.ID, "TBW", StringComparison.OrdinalIgnoreCase)) Then
+            Return False
+        End If
+
         Dim qacTestFunction = functions(oldIndex)
         functions.RemoveAt(oldIndex)
         functions.Insert(newIndex, qacTestFunction)

@@ -474,11 +474,11 @@ Partial Public Class Settings
         Dim widgetUrl As String = "https://qrz-widget.example/" & ourCall & ".png"
         tbQRZ_Widget.Text = widgetUrl
 
-        ' A clipboard failure is ignored, and the copied message below is still shown.
+        ' On a clipboard failure the URL stays in the box, and the copied message below is not shown.
         Try
             Clipboard.SetText(widgetUrl)
         Catch
-            ' ignore clipboard failures silently
+            Return
         End Try
 
         MessageBox.Show("Widget URL copied to clipboard.",

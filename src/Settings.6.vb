@@ -342,10 +342,11 @@ Partial Public Class Settings
                 Threading.Thread.Sleep(200)
                 Dim frequenz As Long
                 ' A reply such as "FA00014074000;" becomes 14074000 and shows as "14,074,000 Hz",
-                ' or "14.074.000" under a German culture. The TryParse result is not checked, so a
-                ' reply that cannot be parsed leaves frequenz at 0 and the dialog reports "0 Hz"
-                ' as a success.
-                Long.TryParse(port.ReadExisting().Replace("FA", "").Replace(";", ""), frequenz)
+                ' or "14.074.000" under a German culture. No reply, or one that cannot be parsed,
+                ' ends in the catch below.
+                If Not Long.TryParse(port.ReadExisting().Replace("FA", "").Replace(";", ""), frequenz) Then
+                    Throw New TimeoutException("Keine gültige Antwort vom Funkgerät.")
+                End If
                 port.Write("MD0;") ' Betriebsart abfragen
                 Threading.Thread.Sleep(200)
                 ' The raw remainder is shown unmapped, and can be empty if the rig has not

@@ -129,6 +129,7 @@ Public Class SpeechManager
         If ctrl Is Nothing OrElse registeredControls.Contains(ctrl) Then Return
 
         registeredControls.Add(ctrl)
+        AddHandler ctrl.Disposed, Sub() registeredControls.Remove(ctrl)
         AddHandler ctrl.GotFocus, AddressOf Control_GotFocus
 
         ' Zusätzlich ValueChanged für Controls registrieren die Werte ändern können

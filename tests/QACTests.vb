@@ -190,6 +190,8 @@ Public Class QACTests
         Ui.Press(main, Keys.Control Or Keys.Q)
         Ui.Press(main, Keys.Right)
         Assert.Contains("Betriebsart", Ui.Spoken())
+        Ui.Press(main, Keys.Control Or Keys.Up)
+        Assert.Contains("nicht verschoben", Ui.Spoken())
 
         Ui.Press(main, Keys.F11)
         Ui.Press(main, Keys.Control Or Keys.Down)

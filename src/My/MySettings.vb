@@ -827,11 +827,7 @@ Partial Friend NotInheritable Class MySettings
         End Set
     End Property
 
-    ''' <summary>
-    ''' The attribute text is two quote characters, not an empty string. On a fresh profile this
-    ''' returns a two-character string, and a String.IsNullOrEmpty test on it is False.
-    ''' </summary>
-    <UserScopedSetting(), DebuggerNonUserCode(), DefaultSettingValue("""""")>
+    <UserScopedSetting(), DebuggerNonUserCode(), DefaultSettingValue("")>
     Public Property myDXAlarmRules() As String
         Get
             Return CType(Me("myDXAlarmRules"), String)
@@ -875,11 +871,7 @@ Partial Friend NotInheritable Class MySettings
         End Set
     End Property
 
-    ''' <summary>
-    ''' Same as myDXAlarmRules: the default is two quote characters, not an empty string, so an
-    ''' emptiness test on a never-saved locator is False.
-    ''' </summary>
-    <UserScopedSetting(), DebuggerNonUserCode(), DefaultSettingValue("""""")>
+    <UserScopedSetting(), DebuggerNonUserCode(), DefaultSettingValue("")>
     Public Property tbMyLocator() As String
         Get
             Return CType(Me("tbMyLocator"), String)

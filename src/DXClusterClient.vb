@@ -77,13 +77,15 @@ Public Class DXClusterClient
         Dim buffer(1023) As Byte
         ' Kept across reads because one line can span several 1024-byte chunks.
         Dim currentLine As New StringBuilder()
+        ' The stream of this connection; a later Connect replaces the field.
+        Dim stream = networkStream
 
         Try
-            While running AndAlso networkStream IsNot Nothing
+            While running AndAlso stream Is networkStream
 
                 Trace.WriteLine("DX READLOOP: warte auf Daten")
 
-                Dim bytesRead As Integer = networkStream.Read(buffer, 0, buffer.Length)
+                Dim bytesRead As Integer = stream.Read(buffer, 0, buffer.Length)
 
                 ' Zero bytes means the server closed the connection; the loop then ends without a
                 ' status event.
@@ -126,7 +128,7 @@ Public Class DXClusterClient
         Catch ex As Exception
             Trace.WriteLine("DX READ ERROR: [" & ex.Message & "]")
 
-            If running Then
+            If running AndAlso stream Is networkStream Then
                 RaiseEvent StatusChanged("DX-Cluster getrennt")
             End If
         End Try

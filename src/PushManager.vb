@@ -45,9 +45,8 @@ Module PushManager
     ''' </summary>
     Public Async Function SendDXSpotPushAsync(ByVal callSign As String, ByVal band As String, ByVal mode As String, ByVal freq As String, ByVal utc As String) As Task(Of Boolean)
         Dim title = callSign
-        ' The date comes from the local clock while utc is passed in, so near midnight both can
-        ' fall on different days.
-        Dim body = band & " • " & mode & vbCrLf & freq & " MHz" & vbCrLf & vbCrLf & DateTime.Now.ToString("dd.MM.yyyy") & vbCrLf & utc & " UTC" & vbCrLf & vbCrLf & "📡 73 QuickLog"
+        ' The date is the UTC date, to go with the utc time passed in.
+        Dim body = band & " • " & mode & vbCrLf & freq & " MHz" & vbCrLf & vbCrLf & DateTime.UtcNow.ToString("dd.MM.yyyy") & vbCrLf & utc & " UTC" & vbCrLf & vbCrLf & "📡 73 QuickLog"
         Return Await SendPushAsync(title, body)
     End Function
 End Module

@@ -19,6 +19,8 @@ Public Class VE7CCClient
     Private _closing As Boolean = False
     Private ReadOnly _telnetBuffer As New List(Of Byte)
     Private ReadOnly _recentServerText As New StringBuilder
+    ' Text after the last line end of a read, completed by the next read.
+    Private _pendingLine As String = String.Empty
 
     Private Const TelnetIac As Byte = 255
     Private Const TelnetSb As Byte = 250
@@ -49,9 +51,11 @@ Public Class VE7CCClient
 
     Private Sub ReadLoop()
         Dim buffer(4095) As Byte
+        ' The stream of this session; a later ConnectAsync replaces the field.
+        Dim stream = _stream
         Try
-            While Not _closing AndAlso IsConnected()
-                Dim count = _stream.Read(buffer, 0, buffer.Length)
+            While Not _closing AndAlso IsConnected() AndAlso stream Is _stream
+                Dim count = stream.Read(buffer, 0, buffer.Length)
                 If count <= 0 Then Exit While
 
                 Dim text = ProcessTelnetBytes(buffer, count)
@@ -79,13 +83,14 @@ Public Class VE7CCClient
         Catch ex As Exception
             ' Disposing the stream in Disconnect makes Read throw, so that exception is not
             ' reported.
-            If Not _closing Then RaiseEvent StatusChanged("VE7CC getrennt: " & ex.Message)
+            If Not _closing AndAlso stream Is _stream Then RaiseEvent StatusChanged("VE7CC getrennt: " & ex.Message)
         End Try
     End Sub
 
     Private Sub SplitAndRaiseLines(ByVal text As String)
-        Dim lines = text.Replace(vbCrLf, vbLf).Replace(vbCr, vbLf).Split(ControlChars.Lf)
-        For Each line In lines
+        Dim lines = (_pendingLine & text).Replace(vbCrLf, vbLf).Replace(vbCr, vbLf).Split(ControlChars.Lf)
+        _pendingLine = lines(lines.Length - 1)
+        For Each line In lines.Take(lines.Length - 1)
             Dim trimmedLine = line.TrimEnd()
             ' Blank lines and trailing whitespace are not raised.
             If trimmedLine.Length = 0 Then Continue For
@@ -243,6 +248,7 @@ Public Class VE7CCClient
         _closing = False
         _telnetBuffer.Clear()
         _recentServerText.Clear()
+        _pendingLine = String.Empty
 
         Try
             RaiseEvent StatusChanged("VE7CC verbindet")

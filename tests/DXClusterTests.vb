@@ -132,6 +132,17 @@ Public Class DXClusterTests
     End Sub
 
     <Fact>
+    Public Sub AVE7CCLineSplitAcrossTwoReadsComesOutWhole()
+        Dim client As New VE7CCClient()
+        Dim lines As New List(Of String)
+        AddHandler client.LineReceived, Sub(line) lines.Add(line)
+        Dim splitAndRaise = GetType(VE7CCClient).GetMethod("SplitAndRaiseLines", BindingFlags.NonPublic Or BindingFlags.Instance)
+        splitAndRaise.Invoke(client, {Spot20m.Substring(0, 30)})
+        splitAndRaise.Invoke(client, {Spot20m.Substring(30) & vbCrLf})
+        Assert.Equal({Spot20m}, lines)
+    End Sub
+
+    <Fact>
     Public Sub F5AnnouncesEachNewSpotAndF6HidesThePanelAndDisconnects()
         MySettings.Default.myHelp = True
         Dim main = StartLoggedIn()

@@ -106,6 +106,7 @@ Public Class CityList
     Private locationResults2 As New List(Of GeoLocation)()
     Private selectedLocation1 As GeoLocation
     Private selectedLocation2 As GeoLocation
+    Private rechenLauf As Integer
 
     Private ReadOnly csvDatei As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "QuickLog", "OrtAuswahl.csv")
     Private gespeicherteOrte As New Dictionary(Of String, GeoLocation)()
@@ -196,7 +197,7 @@ Public Class CityList
                      End If
                  End Function)
 
-        client.DefaultRequestHeaders.UserAgent.ParseAdd("VB.NET QTH Distance Tool")
+        If client.DefaultRequestHeaders.UserAgent.Count = 0 Then client.DefaultRequestHeaders.UserAgent.ParseAdd("VB.NET QTH Distance Tool")
 
         tbQTH1.Tag = "Eigener Standort"
         tbQTH2.Tag = "Standort der Gegenstation"
@@ -237,6 +238,8 @@ Public Class CityList
     End Sub
     Private Async Function btnRechne_Click(sender As Object, e As EventArgs) As Task
 
+        Dim requiredCountryCode As String = ExpectedCountryCode
+        Dim lauf = Interlocked.Increment(rechenLauf)
         Try
 
             lbDistance.Text = ""
@@ -262,11 +265,11 @@ Public Class CityList
 
             ' ---------- Eigener Standort ----------
 
-            Dim requiredCountryCode As String = ExpectedCountryCode
             ' The country filter applies only to the partner search. It is cleared here so the
             ' own-location search accepts any country, and it is restored from requiredCountryCode
-            ' before the partner lookup.
+            ' before the partner lookup and when the run ends.
             Me.ExpectedCountryCode = ""
+            selectedLocation1 = Nothing
 
             ' A valid own locator in the settings takes precedence over the text in tbQTH1, and
             ' that text is kept only as the display name.
@@ -281,8 +284,8 @@ Public Class CityList
                 End If
             End If
 
-            ' selectedLocation1 is a field. When no locator applies, a location kept from an
-            ' earlier run on this form is reused instead of searching tbQTH1 again.
+            ' When no locator applies, tbQTH1 is searched on every run, so an edited text counts;
+            ' a text found before comes back from the saved places without asking again.
             If selectedLocation1 Is Nothing Then
                 selectedLocation1 = Await SucheOrt(tbQTH1.Text.Trim(), locationResults1)
             End If
@@ -367,6 +370,8 @@ Public Class CityList
 
             Me.Close()
 
+        Catch ex As OperationCanceledException When IsDisposed OrElse lauf <> rechenLauf
+            ' SucheOrt stopped waiting for a pick: the form is closed or a newer run has taken over.
         Catch ex As Exception
             ' The form may still be at opacity 0, so it is made visible before the error is shown.
             Me.Opacity = 1
@@ -381,6 +386,7 @@ Public Class CityList
 
         Finally
 
+            Me.ExpectedCountryCode = requiredCountryCode
             Me.Cursor = Cursors.Default
 
         End Try
@@ -390,6 +396,7 @@ Public Class CityList
     ' Suche mit gespeichertem Ort prüfen, keine API aufrufen, zuerst doppelte von der Liste entfernen, falls in Auswahl
     ' speichern, falls neu. Suchergebnis zurückgeben gem. Auswahl
     Private Async Function SucheOrt(ByVal suchtext As String, ByVal resultList As List(Of GeoLocation)) As Task(Of GeoLocation)
+        Dim lauf = rechenLauf
         resultList.Clear()
         lbAuswahl.Items.Clear()
         ' --- Prüfung auf gespeicherten Ort ---
@@ -493,9 +500,11 @@ Public Class CityList
             Me.Opacity = 1
             MessageBox.Show("Mehrere Orte gefunden. Bitte Ort auswählen.")
             Dim checkauswahl = -1
-            ' Polls every 200 ms and returns only after an entry is selected in lbAuswahl.
+            ' Polls every 200 ms and returns only after an entry is selected in lbAuswahl. Once the
+            ' form is closed or another run has started and refills the list, it cancels instead.
             Do
                 Await Task.Delay(200)
+                If IsDisposed OrElse lauf <> rechenLauf Then Throw New OperationCanceledException()
                 If lbAuswahl.SelectedIndex >= 0 Then
                     checkauswahl = lbAuswahl.SelectedIndex
                 End If
@@ -510,9 +519,9 @@ Public Class CityList
     Private Async Function HoleLokaleZeit(ByVal loc As GeoLocation) As Task(Of String)
         Try
             Dim apiKey = "YOUR_TIMEZONEDB_API_KEY"
-            ' Unix seconds of ReferenceUtc. A Utc value is used as is, while a Local or
-            ' Unspecified one is converted from local time first.
-            Dim unixTime = CLng((ReferenceUtc.ToUniversalTime() - New DateTime(1970, 1, 1, 0, 0, 0, DateTimeKind.Utc)).TotalSeconds)
+            ' Unix seconds of ReferenceUtc. A Local value is converted to UTC first, while a Utc or
+            ' Unspecified one is used as is.
+            Dim unixTime = CLng((If(ReferenceUtc.Kind = DateTimeKind.Local, ReferenceUtc.ToUniversalTime(), ReferenceUtc) - New DateTime(1970, 1, 1, 0, 0, 0, DateTimeKind.Utc)).TotalSeconds)
             Dim url = $"https://api.timezonedb.com/v2.1/get-time-zone?key={apiKey}&format=json&by=position&lat={loc.Lat.ToString(Globalization.CultureInfo.InvariantCulture)}&lng={loc.Lon.ToString(Globalization.CultureInfo.InvariantCulture)}&time={unixTime.ToString(Globalization.CultureInfo.InvariantCulture)}"
 
 

@@ -22,9 +22,9 @@ Public Class QsoTimeService
         Try
             ' API-Key direkt hier eintragen
             Dim apiKey As String = "YOUR_TIMEZONEDB_API_KEY"
-            ' Unix seconds, e.g. 1970-01-02 00:00 UTC gives 86400. ToUniversalTime treats
-            ' Unspecified kind as local time.
-            Dim unixTime As Long = CLng((DateTime.SpecifyKind(referenceUtc.ToUniversalTime(), DateTimeKind.Utc) -
+            ' Unix seconds, e.g. 1970-01-02 00:00 UTC gives 86400. Only a Local kind is converted;
+            ' an Unspecified one is taken as UTC.
+            Dim unixTime As Long = CLng((DateTime.SpecifyKind(If(referenceUtc.Kind = DateTimeKind.Local, referenceUtc.ToUniversalTime(), referenceUtc), DateTimeKind.Utc) -
                                          New DateTime(1970, 1, 1, 0, 0, 0, DateTimeKind.Utc)).TotalSeconds)
 
             Dim uri As String =

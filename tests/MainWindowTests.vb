@@ -85,6 +85,38 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub CityListRecalculatesWithTheEditedPlacesAfterAFailedSearch()
+        Dim places = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "QuickLog", "OrtAuswahl.csv")
+        Dim saved = If(File.Exists(places), File.ReadAllText(places), Nothing)
+        Directory.CreateDirectory(Path.GetDirectoryName(places))
+        File.WriteAllLines(places, {"Berlin;52.52;13.405", "Hamburg;53.55;10.0", "München;48.137;11.575"})
+        MySettings.Default.tbMyLocator = ""
+        Ui.StartMainWindow()
+        Try
+            Dim cityList As New CityList With {.ExpectedCountryCode = "DE"}
+            cityList.tbQTH1.Text = "Berlinn"
+            cityList.tbQTH2.Text = "München"
+            Dim failed = Ui.Messages.Count
+            cityList.Show()
+            Assert.True(Ui.WaitFor(Function() Ui.Messages.Count > failed, 20000))
+            Assert.Equal("DE", cityList.ExpectedCountryCode)
+
+            cityList.tbQTH1.Text = "Berlin"
+            cityList.tbQTH2.Text = "Münchn"
+            failed = Ui.Messages.Count
+            Ui.Click(cityList.btnRechne)
+            Assert.True(Ui.WaitFor(Function() Ui.Messages.Count > failed, 20000))
+            cityList.tbQTH1.Text = "Hamburg"
+            cityList.tbQTH2.Text = "München"
+            Ui.Click(cityList.btnRechne)
+            Assert.True(Ui.WaitFor(Function() cityList.IsDisposed, 20000))
+            Assert.InRange(Double.Parse(cityList.ResultDistance), 600, 625)
+        Finally
+            If saved Is Nothing Then File.Delete(places) Else File.WriteAllText(places, saved)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DeleteClearsTheInputBoxes()
         Dim main = Ui.StartMainWindow()
         main.tbCall.Text = "EA8XYZ"

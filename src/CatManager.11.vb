@@ -124,10 +124,14 @@ Partial Public Class CatManager
                 serial.Write("EX0720;")
             End SyncLock
 
-            ' Returns True after the delay as long as the write did not throw.
+            ' Same settle-then-verify pattern as SetDataPortUSB; success requires GetDataPort to
+            ' report 0.
             Thread.Sleep(300)
 
-            Return True
+            For i As Integer = 1 To 5
+                If GetDataPort() = 0 Then Return True
+                Thread.Sleep(150)
+            Next
 
         Catch ex2 As System.IO.IOException
             RaiseEvent StatusChanged("error: Connection lost while setting data port to DATA.")

@@ -350,10 +350,11 @@ Partial Public Class CatManager
                 Dim responseBuffer As String = ""
 
                 While DateTime.Now < timeout
-                    If serial.BytesToRead > 0 Then
+                    If serial.BytesToRead > 0 OrElse responseBuffer.Contains(";") Then
                         ' Bytes are appended across polls, so a reply split over several reads is
-                        ' still reassembled before the ";" search.
-                        responseBuffer &= serial.ReadExisting()
+                        ' still reassembled before the ";" search. A complete message still in the
+                        ' buffer is searched without waiting for new bytes.
+                        If serial.BytesToRead > 0 Then responseBuffer &= serial.ReadExisting()
 
                         Dim idx = responseBuffer.IndexOf(";"c)
                         If idx >= 0 Then
@@ -393,7 +394,9 @@ Partial Public Class CatManager
         ' Exceptions return False with no StatusChanged event.
         Try
             Dim command As String = "EX026" & value.ToString("000") & ";"
-            serial.Write(command)
+            SyncLock readLock
+                serial.Write(command)
+            End SyncLock
             Return True
         Catch
             Return False
@@ -412,10 +415,11 @@ Partial Public Class CatManager
                 serial.Write("ML1;")
 
                 Dim timeout = DateTime.Now.AddMilliseconds(1000)
+                Dim response As String = ""
                 While DateTime.Now < timeout
-                    ' Each pass only sees the bytes read in that pass, and "ML1" may appear
-                    ' anywhere in them.
-                    Dim response As String = serial.ReadExisting()
+                    ' Each pass appends the bytes read in that pass, so a reply split over reads
+                    ' is reassembled, and "ML1" may appear anywhere in them.
+                    response &= serial.ReadExisting()
                     If response.Contains("ML1") Then
                         Dim index As Integer = response.IndexOf("ML1")
                         ' Requires three characters after "ML1"; for example, "ML1050;" gives

@@ -105,13 +105,15 @@ Partial Public Class CatManager
                 serial.DiscardInBuffer()
                 serial.Write("SM0;")
                 Dim timeout = DateTime.Now.AddMilliseconds(1000)
+                Dim buffer As String = ""
                 While DateTime.Now < timeout
-                    ' ReadExisting returns whatever has arrived so far, and each pass tests only
-                    ' that text. A reply that arrives in pieces does not match, and polling
-                    ' continues until the deadline.
+                    ' ReadExisting returns whatever has arrived so far, and each pass appends it
+                    ' to buffer and tests all of it. A reply that arrives in pieces matches once
+                    ' its last piece is in.
                     Dim resp = serial.ReadExisting()
                     If Not String.IsNullOrWhiteSpace(resp) Then
-                        resp = resp.Trim()
+                        buffer &= resp
+                        resp = buffer.Trim()
                         Dim val As Integer
                         ' Trim runs first, so a trailing CR/LF or space does not stop the ";"
                         ' check from matching.
@@ -146,10 +148,12 @@ Partial Public Class CatManager
                 serial.DiscardInBuffer()
                 serial.Write($"RM{meterNumber};")
                 Dim timeout = DateTime.Now.AddMilliseconds(1000)
+                Dim buffer As String = ""
                 While DateTime.Now < timeout
                     Dim resp = serial.ReadExisting()
                     If Not String.IsNullOrWhiteSpace(resp) Then
-                        resp = resp.Trim()
+                        buffer &= resp
+                        resp = buffer.Trim()
                         Dim val As Integer
                         If resp.StartsWith("RM" & meterNumber.ToString()) AndAlso resp.EndsWith(";") Then
                             ' Takes the text between the prefix and the terminator, e.g. "RM5123;"
@@ -193,10 +197,12 @@ Partial Public Class CatManager
                 serial.DiscardInBuffer()
                 serial.Write("RA0;")
                 Dim timeout = DateTime.Now.AddMilliseconds(1000)
+                Dim buffer As String = ""
                 While DateTime.Now < timeout
                     Dim resp = serial.ReadExisting()
                     If Not String.IsNullOrWhiteSpace(resp) Then
-                        resp = resp.Trim()
+                        buffer &= resp
+                        resp = buffer.Trim()
                         Dim val As Integer
                         ' Only the single character after the prefix is parsed, and any other
                         ' value is ignored while polling continues.
@@ -233,10 +239,12 @@ Partial Public Class CatManager
                 serial.DiscardInBuffer()
                 serial.Write("PA0;")
                 Dim timeout = DateTime.Now.AddMilliseconds(1000)
+                Dim buffer As String = ""
                 While DateTime.Now < timeout
                     Dim resp = serial.ReadExisting()
                     If Not String.IsNullOrWhiteSpace(resp) Then
-                        resp = resp.Trim()
+                        buffer &= resp
+                        resp = buffer.Trim()
                         Dim val As Integer
                         If resp.StartsWith("PA0") AndAlso resp.EndsWith(";") AndAlso Integer.TryParse(resp.Substring(3, 1), val) Then
                             ' Only 0, 1 and 2 are accepted, which is the same range that
@@ -275,10 +283,12 @@ Partial Public Class CatManager
                 serial.DiscardInBuffer()
                 serial.Write("BC0;")
                 Dim timeout = DateTime.Now.AddMilliseconds(1000)
+                Dim buffer As String = ""
                 While DateTime.Now < timeout
                     Dim resp = serial.ReadExisting()
                     If Not String.IsNullOrWhiteSpace(resp) Then
-                        resp = resp.Trim()
+                        buffer &= resp
+                        resp = buffer.Trim()
                         Dim val As Integer
                         If resp.StartsWith("BC0") AndAlso resp.EndsWith(";") AndAlso Integer.TryParse(resp.Substring(3, 1), val) Then
                             If val = 0 OrElse val = 1 Then
@@ -313,10 +323,12 @@ Partial Public Class CatManager
                 serial.DiscardInBuffer()
                 serial.Write("NB0;")
                 Dim timeout = DateTime.Now.AddMilliseconds(1000)
+                Dim buffer As String = ""
                 While DateTime.Now < timeout
                     Dim resp = serial.ReadExisting()
                     If Not String.IsNullOrWhiteSpace(resp) Then
-                        resp = resp.Trim()
+                        buffer &= resp
+                        resp = buffer.Trim()
                         Dim val As Integer
                         If resp.StartsWith("NB0") AndAlso resp.EndsWith(";") AndAlso Integer.TryParse(resp.Substring(3, 1), val) Then
                             If val = 0 OrElse val = 1 Then
@@ -351,10 +363,12 @@ Partial Public Class CatManager
                 serial.DiscardInBuffer()
                 serial.Write("NL0;")
                 Dim timeout = DateTime.Now.AddMilliseconds(1000)
+                Dim buffer As String = ""
                 While DateTime.Now < timeout
                     Dim resp = serial.ReadExisting()
                     If Not String.IsNullOrWhiteSpace(resp) Then
-                        resp = resp.Trim() ' Remove leading/trailing whitespace
+                        buffer &= resp
+                        resp = buffer.Trim() ' Remove leading/trailing whitespace
                         Dim val As Integer
                         If resp.StartsWith("NL0") AndAlso resp.EndsWith(";") Then
                             ' Unlike the on/off readers, this parses every digit before ";", e.g.
@@ -397,10 +411,12 @@ Partial Public Class CatManager
                 serial.DiscardInBuffer()
                 serial.Write("NR0;")
                 Dim timeout = DateTime.Now.AddMilliseconds(1000)
+                Dim buffer As String = ""
                 While DateTime.Now < timeout
                     Dim resp = serial.ReadExisting()
                     If Not String.IsNullOrWhiteSpace(resp) Then
-                        resp = resp.Trim()
+                        buffer &= resp
+                        resp = buffer.Trim()
                         Dim val As Integer
                         If resp.StartsWith("NR0") AndAlso resp.EndsWith(";") AndAlso Integer.TryParse(resp.Substring(3, 1), val) Then
                             If val = 0 OrElse val = 1 Then

@@ -32,10 +32,9 @@ Partial Public Class CatManager
                 While DateTime.Now < timeout
                     Dim resp As String = serial.ReadExisting()
                     If Not String.IsNullOrWhiteSpace(resp) Then
-                        ' Each read replaces the previous text instead of appending to it. A reply
-                        ' counts only if a single ReadExisting returns it whole; otherwise the
-                        ' loop keeps polling until the deadline and -1 comes back.
-                        partialResponse = resp.Trim()
+                        ' Each read is appended to the previous text, so a reply that arrives in
+                        ' pieces is tested whole once its last piece is in.
+                        partialResponse &= resp.Trim()
                         Dim dnrLevel As Integer
                         If partialResponse.StartsWith("RL0") AndAlso
                            partialResponse.EndsWith(";") AndAlso
@@ -101,7 +100,7 @@ Partial Public Class CatManager
                 While DateTime.Now < timeout
                     Dim resp As String = serial.ReadExisting()
                     If Not String.IsNullOrWhiteSpace(resp) Then
-                        partialResponse = resp.Trim()
+                        partialResponse &= resp.Trim()
                         Dim antennaTunerStatus As Integer
 
                         If partialResponse.StartsWith("AC") AndAlso
@@ -208,7 +207,7 @@ Partial Public Class CatManager
                 While DateTime.Now < timeout
                     Dim resp As String = serial.ReadExisting()
                     If Not String.IsNullOrWhiteSpace(resp) Then
-                        partialResponse = resp.Trim()
+                        partialResponse &= resp.Trim()
                         Dim clarifierStatus As Integer
                         If partialResponse.StartsWith("RT") AndAlso
                        partialResponse.EndsWith(";") AndAlso

@@ -746,18 +746,20 @@ Partial Public Class CatManager
                 serial.Write("NA0;")
 
                 Dim waitUntil As Date = Date.Now.AddMilliseconds(1000)
+                Dim buffer As String = ""
 
                 While Date.Now < waitUntil
 
                     Dim CATResponse As String = serial.ReadExisting()
                     If Not String.IsNullOrWhiteSpace(CATResponse) Then
 
-                        CATResponse = CATResponse.Trim()
+                        buffer &= CATResponse
+                        CATResponse = buffer.Trim()
 
                         If CATResponse.StartsWith("NA0") AndAlso CATResponse.EndsWith(";") Then
                             Dim result As Integer
-                            ' For example, the reply "NA01;" gives Substring(3, 1) = "1". Each
-                            ' ReadExisting chunk is checked on its own.
+                            ' For example, the reply "NA01;" gives Substring(3, 1) = "1". The
+                            ' ReadExisting chunks are appended and checked together.
                             If Integer.TryParse(CATResponse.Substring(3, 1), result) Then
                                 If result = 0 OrElse result = 1 Then
                                     Return result

@@ -58,6 +58,8 @@ Partial Public Class CatManager
 
     Public Sub Connect(portName As String, baudrate As Integer)
         Try
+            ' A port still open from an earlier Connect is closed first, so it is not left held.
+            If serial IsNot Nothing AndAlso serial.IsOpen Then serial.Close()
             serial = New SerialPort(portName, baudrate)
             serial.Parity = Parity.None
             serial.DataBits = 8

@@ -104,4 +104,18 @@ Public Class CatTests
         main.Cat.SetContourFrequency(800)
         Assert.Equal(800, main.Cat.GetContourFrequency())
     End Sub
+
+    <Fact>
+    Public Sub RepliesThatArriveInTwoPiecesAreReadWhole()
+        Using slowRadio As New RadioStandIn(splitReplies:=True)
+            Dim cat As New CatManager()
+            cat.Connect(slowRadio.Port, 38400)
+            ' Under Mono a getter that misses the reply blocks in ReadExisting, so the reads get a deadline.
+            Dim read = Threading.Tasks.Task.Run(Function() {cat.GetSMeter(), cat.GetVoltage(), cat.GetMonitorLevel(),
+                                                          cat.GetDNRLevel(), cat.GetAntennaTuner(), cat.GetClarifier(), cat.GetNarrow()})
+            Assert.True(read.Wait(10000))
+            Assert.Equal({45, 138, 50, 7, 0, 0, 0}, read.Result)
+            cat.Disconnect()
+        End Using
+    End Sub
 End Class

@@ -13,6 +13,11 @@ Public Class RadioStandIn
     Private ReadOnly radio As Process
 
     Public Sub New()
+        Me.New(False)
+    End Sub
+
+    ''' <summary>With splitReplies the stand-in sends each reply in two pieces (its --split).</summary>
+    Friend Sub New(splitReplies As Boolean)
         Dim folder = Path.Combine(Path.GetTempPath(), "zenlara-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         Port = Path.Combine(folder, "ttyZEN")
@@ -23,7 +28,7 @@ Public Class RadioStandIn
             Threading.Thread.Sleep(50)
         Loop
         Dim exe = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "Radio", "bin", "Debug", "net48", "Radio.exe"))
-        radio = Process.Start(New ProcessStartInfo("mono", $"""{exe}"" {rig}") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        radio = Process.Start(New ProcessStartInfo("mono", $"""{exe}"" {rig}{If(splitReplies, " --split", "")}") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         radio.BeginOutputReadLine()
         Threading.Thread.Sleep(1000)
     End Sub

@@ -1,12 +1,12 @@
 ' Radio: a stand-in for the transceiver on the far end of ZENLARA's CAT line. It speaks the
 ' Yaesu-style ASCII commands that CatManager sends (each ends in ";"), keeps the state that set
-' commands set, answers every query at once with one matching reply in one write, stays silent on
-' set commands and sends nothing unasked. Each command received is printed as "RX FA;", each reply
-' as "TX FA014074000;".
+' commands set, answers every query at once with one matching reply in one write (with --split in
+' two writes 50 ms apart, as a slow serial line delivers it), stays silent on set commands and sends
+' nothing unasked. Each command received is printed as "RX FA;", each reply as "TX FA014074000;".
 '
 ' Run (from the repo root):
 '   socat pty,raw,echo=0,link=/tmp/ttyZEN pty,raw,echo=0,link=/tmp/ttyRIG &
-'   mono stubs/Radio/bin/Release/net48/Radio.exe /tmp/ttyRIG &
+'   mono stubs/Radio/bin/Release/net48/Radio.exe /tmp/ttyRIG [--split] &
 '   LD_PRELOAD=$PWD/stubs/ptyshim/ptyshim.so mono <program>.exe     (its COM port: /tmp/ttyZEN)
 ' Build: cd stubs/Radio && dotnet build -c Release
 Option Strict On
@@ -175,6 +175,7 @@ Module Radio
 
     Sub Main(args As String())
         Dim path = If(args.Length > 0, args(0), "/tmp/ttyRIG")
+        Dim split = args.Contains("--split")
         For i = 1 To Channels
             Memory(i) = EmptyRecord : Names(i) = New String(" "c, 12)
         Next
@@ -199,7 +200,9 @@ Module Radio
                     Dim reply = Handle(cmd)
                     If reply IsNot Nothing Then
                         Dim bytes = Encoding.ASCII.GetBytes(reply & ";")
-                        port.Write(bytes, 0, bytes.Length)
+                        Dim half = If(split, bytes.Length \ 2, 0)
+                        If half > 0 Then port.Write(bytes, 0, half) : port.Flush() : Threading.Thread.Sleep(50)
+                        port.Write(bytes, half, bytes.Length - half)
                         port.Flush()
                         Console.WriteLine("TX " & reply & ";")
                     End If

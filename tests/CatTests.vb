@@ -1,6 +1,6 @@
 Imports ZENLARA.My
 
-''' <summary>Issue 4: CAT against the radio stand-in, the rig list and the Tri-Band-Watch.</summary>
+''' <summary>CAT against the radio stand-in, the rig list and the Tri-Band-Watch.</summary>
 <Collection("UI")>
 Public Class CatTests
     Implements IClassFixture(Of RadioStandIn), IDisposable

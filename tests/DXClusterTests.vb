@@ -3,7 +3,7 @@ Imports System.Net
 Imports System.Reflection
 Imports ZENLARA.My
 
-''' <summary>Issue 6: the DX cluster panel against the cluster stand-in, DX alarms and their rules.</summary>
+''' <summary>The DX cluster panel against the cluster stand-in, DX alarms and their rules.</summary>
 <Collection("UI")>
 Public Class DXClusterTests
     Implements IClassFixture(Of ClusterStandIn), IClassFixture(Of RadioStandIn), IDisposable

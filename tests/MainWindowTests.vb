@@ -1,7 +1,7 @@
 Imports System.IO
 Imports ZENLARA.My
 
-''' <summary>Issue 3: the main window's keys, the country list and the NavBar.</summary>
+''' <summary>The main window's keys, the country list and the NavBar.</summary>
 <Collection("UI")>
 Public Class MainWindowTests
     Implements IDisposable

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports ZENLARA.My
 
-''' <summary>Issue 5: QAC mode against the radio stand-in, and the order kept by the Settings window.</summary>
+''' <summary>QAC mode against the radio stand-in, and the order kept by the Settings window.</summary>
 <Collection("UI")>
 Public Class QACTests
     Implements IClassFixture(Of RadioStandIn), IDisposable

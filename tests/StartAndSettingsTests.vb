@@ -1,7 +1,7 @@
 Imports System.IO
 Imports ZENLARA.My
 
-''' <summary>Issue 2: start, the Settings window, the profile backup and spoken feedback.</summary>
+''' <summary>Start, the Settings window, the profile backup and spoken feedback.</summary>
 <Collection("UI")>
 Public Class StartAndSettingsTests
     Implements IDisposable

@@ -245,11 +245,11 @@ Partial Public Class CatManager
 
 
     Public Function GetXIT() As Boolean
-        Dim response = ExecuteRawCATCommand("XT;", 1500)
+        Dim responses = ExecuteRawCATCommand("XT;", 1500)
         ' False is returned both when XIT is off and when no usable reply arrives.
-        If response Is Nothing OrElse response.Count = 0 Then Return False
+        If responses Is Nothing OrElse responses.Count = 0 Then Return False
 
-        For Each reply In response
+        For Each reply In responses
             ' The first XT1; or XT0; in the list decides. Case and surrounding whitespace are
             ' ignored.
             Dim clean = reply.Trim().ToUpperInvariant()
@@ -261,18 +261,17 @@ Partial Public Class CatManager
     End Function
 
     Public Function SetXIT(enabled As Boolean) As Boolean
-        Dim command = If(enabled, "XT1;", "XT0;")
-        SendCommand(command)
+        SendCommand(If(enabled, "XT1;", "XT0;"))
 
         ' The pause lets the radio apply the change before the read-back. True is returned only if
         ' the read-back shows the requested state.
         Threading.Thread.Sleep(150) ' Wait briefly for radio to apply
 
-        Dim response = ExecuteRawCATCommand("XT;", 1500)
-        If response Is Nothing OrElse response.Count = 0 Then Return False
+        Dim responses = ExecuteRawCATCommand("XT;", 1500)
+        If responses Is Nothing OrElse responses.Count = 0 Then Return False
 
         Dim expected = If(enabled, "XT1;", "XT0;")
-        For Each reply In response
+        For Each reply In responses
             If reply.Trim().ToUpperInvariant() = expected Then Return True
         Next
 
@@ -310,8 +309,7 @@ Partial Public Class CatManager
 
                 value = Math.Max(0, Math.Min(255, value)) ' Clamp between 0 and 255
                 ' Formatted to three digits, so 5 gives "AG0005;", the same form GetAFGain parses.
-                Dim cmd = "AG0" & value.ToString("000") & ";"
-                serial.Write(cmd)
+                serial.Write("AG0" & value.ToString("000") & ";")
                 Return True
             Catch ex As System.IO.IOException
                 RaiseEvent StatusChanged("error: Connection lost while setting AF gain.")
@@ -330,8 +328,7 @@ Partial Public Class CatManager
                 If serial Is Nothing OrElse Not serial.IsOpen Then Return False
 
                 value = Math.Max(0, Math.Min(255, value)) ' Clamp between 0 and 255
-                Dim cmd = "RG0" & value.ToString("000") & ";"
-                serial.Write(cmd)
+                serial.Write("RG0" & value.ToString("000") & ";")
                 Return True
             Catch ex As System.IO.IOException
                 RaiseEvent StatusChanged("error: Connection lost while setting RF gain.")
@@ -350,8 +347,7 @@ Partial Public Class CatManager
                 If serial Is Nothing OrElse Not serial.IsOpen Then Return False
 
                 value = Math.Max(0, Math.Min(100, value)) ' Clamp between 0 and 100
-                Dim cmd = "SQ0" & value.ToString("000") & ";"
-                serial.Write(cmd)
+                serial.Write("SQ0" & value.ToString("000") & ";")
                 Return True
             Catch ex As System.IO.IOException
                 RaiseEvent StatusChanged("error: Connection lost while setting squelch.")
@@ -401,8 +397,7 @@ Partial Public Class CatManager
 
                 ' The lower bound is 1, so a request for 0 sends "RL001;".
                 value = Math.Max(1, Math.Min(15, value))
-                Dim cmd = "RL0" & value.ToString("00") & ";"
-                serial.Write(cmd)
+                serial.Write("RL0" & value.ToString("00") & ";")
                 Return True
             Catch ex As System.IO.IOException
                 RaiseEvent StatusChanged("error: Connection lost while setting noise reduction level.")
@@ -456,8 +451,7 @@ Partial Public Class CatManager
                 ' Only these two states are sent, and they are the two values GetManualNotch
                 ' accepts.
                 Dim valueStr = If(enabled, "001", "000")
-                Dim cmd = "BP00" & valueStr & ";"
-                serial.Write(cmd)
+                serial.Write("BP00" & valueStr & ";")
                 Return True
             Catch ex As System.IO.IOException
                 RaiseEvent StatusChanged("error: Connection lost while setting manual notch.")
@@ -507,8 +501,7 @@ Partial Public Class CatManager
         SyncLock readLock
             Try
                 Dim value = If(enabled, "001", "000")
-                Dim cmd = "BP00" & value & ";"
-                serial.Write(cmd)
+                serial.Write("BP00" & value & ";")
                 Return True
             Catch
                 Return False

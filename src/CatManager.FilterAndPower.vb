@@ -146,9 +146,8 @@ Partial Public Class CatManager
                 ' The enabled state is sent as the same four-character field that
                 ' GetContourEnabled decodes.
                 Dim valueStr As String = If(enabled, "0001", "0000")
-                Dim cmd As String = "CO00" & valueStr & ";"
 
-                serial.Write(cmd)
+                serial.Write("CO00" & valueStr & ";")
                 Return True
             Catch
                 Return False

@@ -13,8 +13,7 @@ Partial Public Class CatManager
         SyncLock readLock
             Try
                 Dim onOffValue = If(enabled, "1", "0")
-                Dim command = $"PR0{onOffValue};"
-                serial.Write(command)
+                serial.Write($"PR0{onOffValue};")
 
                 ' True only means the command was written. Any reply, including "error;", is not
                 ' read here and is left in the input for a later read.
@@ -78,8 +77,7 @@ Partial Public Class CatManager
                 ' "PL100;" and 0 becomes "PL001;".
                 Dim clampedValue = Math.Max(1, Math.Min(100, value))
                 Dim paddedValue = clampedValue.ToString("000")
-                Dim command = $"PL{paddedValue};"
-                serial.Write(command)
+                serial.Write($"PL{paddedValue};")
 
                 Return True
             Catch ex As IO.IOException
@@ -121,8 +119,7 @@ Partial Public Class CatManager
                         If (response.StartsWith("error")) Then
                             Return Nothing
                         ElseIf response.StartsWith("VX") AndAlso response.EndsWith(";") AndAlso response.Length = 4 Then
-                            Dim vxValue = response.Substring(2, 1)
-                            Select Case vxValue
+                            Select Case response.Substring(2, 1)
                                 Case "0"
                                     Return False
                                 Case "1"
@@ -149,8 +146,7 @@ Partial Public Class CatManager
         SyncLock readLock
             Try
                 Dim onOffValue = If(enabled, "1", "0")
-                Dim command = $"VX{onOffValue};"
-                serial.Write(command)
+                serial.Write($"VX{onOffValue};")
 
                 Return True
             Catch ex As IO.IOException
@@ -204,8 +200,7 @@ Partial Public Class CatManager
                 ' Lower bound is 0 here, unlike the speech processor level, which starts at 1.
                 Dim clampedValue = Math.Max(0, Math.Min(100, value))
                 Dim paddedValue = clampedValue.ToString("000")
-                Dim command = $"EX143{paddedValue};"
-                serial.Write(command)
+                serial.Write($"EX143{paddedValue};")
 
                 Return True
             Catch ex As IO.IOException
@@ -264,8 +259,7 @@ Partial Public Class CatManager
                 Dim clampedValue = Math.Max(30, Math.Min(3000, value))
                 ' Four digits because the maximum is 3000: 30 is sent as "EX1440030;".
                 Dim paddedValue = clampedValue.ToString("0000")
-                Dim command = $"EX144{paddedValue};"
-                serial.Write(command)
+                serial.Write($"EX144{paddedValue};")
 
                 Return True
             Catch ex As IO.IOException
@@ -318,8 +312,7 @@ Partial Public Class CatManager
             Try
                 Dim clampedValue = Math.Max(0, Math.Min(100, value))
                 Dim paddedValue = clampedValue.ToString("000")
-                Dim command = $"EX145{paddedValue};"
-                serial.Write(command)
+                serial.Write($"EX145{paddedValue};")
 
                 Return True
             Catch ex As IO.IOException
@@ -506,8 +499,7 @@ Partial Public Class CatManager
                 ' The on/off state is sent as a three-digit field, "001" or "000", not a single
                 ' digit.
                 Dim value = If(enabled, "001", "000")
-                Dim command = $"ML0{value};"
-                serial.Write(command)
+                serial.Write($"ML0{value};")
 
                 Return True
             Catch ex As IO.IOException

@@ -65,24 +65,24 @@ Partial Public Class CatManager
     End Function
     Public Function SetMode(modeName As String) As Boolean
         If serial Is Nothing OrElse Not serial.IsOpen Then Return False
-        Dim cmd As String
+        Dim modeCode As String
         ' Trim runs outside the Try, so modeName must not be Nothing. CW-U and CW-L are accepted
         ' as aliases of CW-USB and CW-LSB.
         Select Case modeName.Trim().ToUpperInvariant()
-            Case "LSB" : cmd = "1"
-            Case "USB" : cmd = "2"
-            Case "CW-USB", "CW-U" : cmd = "3"
-            Case "FM" : cmd = "4"
-            Case "AM" : cmd = "5"
-            Case "RTTY-LSB" : cmd = "6"
-            Case "CW-LSB", "CW-L" : cmd = "7"
-            Case "DATA-LSB" : cmd = "8"
-            Case "RTTY-USB" : cmd = "9"
-            Case "DATA-FM" : cmd = "A"
-            Case "FM-N" : cmd = "B"
-            Case "DATA-USB" : cmd = "C"
-            Case "AM-N" : cmd = "D"
-            Case "C4FM" : cmd = "E"
+            Case "LSB" : modeCode = "1"
+            Case "USB" : modeCode = "2"
+            Case "CW-USB", "CW-U" : modeCode = "3"
+            Case "FM" : modeCode = "4"
+            Case "AM" : modeCode = "5"
+            Case "RTTY-LSB" : modeCode = "6"
+            Case "CW-LSB", "CW-L" : modeCode = "7"
+            Case "DATA-LSB" : modeCode = "8"
+            Case "RTTY-USB" : modeCode = "9"
+            Case "DATA-FM" : modeCode = "A"
+            Case "FM-N" : modeCode = "B"
+            Case "DATA-USB" : modeCode = "C"
+            Case "AM-N" : modeCode = "D"
+            Case "C4FM" : modeCode = "E"
             Case Else : Return False
         End Select
 
@@ -90,7 +90,7 @@ Partial Public Class CatManager
             Try
                 ' Nothing is read back. True means the command was written, not that the radio
                 ' applied it.
-                serial.Write("MD0" & cmd & ";")
+                serial.Write("MD0" & modeCode & ";")
                 Return True
             Catch
                 Return False
@@ -221,10 +221,10 @@ Partial Public Class CatManager
     End Function
     Public Function SetATT(enabled As Boolean) As Boolean
         If serial Is Nothing OrElse Not serial.IsOpen Then Return False
-        Dim cmd = If(enabled, "1", "0")
+        Dim onOffValue = If(enabled, "1", "0")
         SyncLock readLock
             Try
-                serial.Write("RA0" & cmd & ";")
+                serial.Write("RA0" & onOffValue & ";")
                 Return True
             Catch
                 Return False
@@ -305,10 +305,10 @@ Partial Public Class CatManager
     End Function
     Public Function SetDNF(enabled As Boolean) As Boolean
         If serial Is Nothing OrElse Not serial.IsOpen Then Return False
-        Dim cmd = If(enabled, "1", "0")
+        Dim onOffValue = If(enabled, "1", "0")
         SyncLock readLock
             Try
-                serial.Write("BC0" & cmd & ";")
+                serial.Write("BC0" & onOffValue & ";")
                 Return True
             Catch
                 Return False
@@ -345,10 +345,10 @@ Partial Public Class CatManager
     End Function
     Public Function SetNoiseBlanker(enabled As Boolean) As Boolean
         If serial Is Nothing OrElse Not serial.IsOpen Then Return False
-        Dim cmd = If(enabled, "1", "0")
+        Dim onOffValue = If(enabled, "1", "0")
         SyncLock readLock
             Try
-                serial.Write("NB0" & cmd & ";")
+                serial.Write("NB0" & onOffValue & ";")
                 Return True
             Catch
                 Return False
@@ -433,10 +433,10 @@ Partial Public Class CatManager
     End Function
     Public Function SetDNR(enabled As Boolean) As Boolean
         If serial Is Nothing OrElse Not serial.IsOpen Then Return False
-        Dim cmd = If(enabled, "1", "0")
+        Dim onOffValue = If(enabled, "1", "0")
         SyncLock readLock
             Try
-                serial.Write("NR0" & cmd & ";")
+                serial.Write("NR0" & onOffValue & ";")
                 Return True
             Catch
                 Return False

@@ -659,8 +659,7 @@ Partial Public Class CatManager
 
                 ' The whole exchange must finish within 150 ms, against 1000 ms in
                 ' GetMemoryChannelDetails, and a slower reply gives Nothing.
-                Dim start As DateTime = DateTime.Now
-                Dim timeout As DateTime = start.AddMilliseconds(150) ' Slightly more headroom
+                Dim timeout As DateTime = DateTime.Now.AddMilliseconds(150) ' Slightly more headroom
                 Dim buffer As String = ""
 
                 While DateTime.Now < timeout
@@ -777,7 +776,7 @@ Partial Public Class CatManager
                                     Dim txClar = frame.Substring(20, 1)
                                     Dim modeCode = frame.Substring(21, 1)
                                     ' Only "1" at index 22 sets IsMemoryMode.
-                                    Dim isMemoryMode = frame.Substring(22, 1)
+                                    Dim memoryModeFlag = frame.Substring(22, 1)
                                     Dim toneMode = frame.Substring(23, 1)
                                     Dim shiftType = frame.Substring(26, 1)
 
@@ -809,7 +808,7 @@ Partial Public Class CatManager
                                     .TXClarifierEnabled = (txClar = "1"),
                                     .ModeCode = modeCode,
                                     .ModeName = GetMemoryModeName(modeCode),
-                                    .IsMemoryMode = (isMemoryMode = "1"),
+                                    .IsMemoryMode = (memoryModeFlag = "1"),
                                     .ToneMode = toneModeNum,
                                     .RepeaterShift = shiftTypeNum
                                 }

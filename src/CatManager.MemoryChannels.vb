@@ -267,14 +267,14 @@ Partial Public Class CatManager
         Dim analysis As New MemoryChannelAnalysis()
 
         Dim startChannel As Integer
-        Dim currentChannelBeforeLoop As Integer
+        Dim currentChannel As Integer
 
         startChannel = GetMemoryChannel()
         If startChannel < 1 OrElse startChannel > 117 Then
             Return Nothing
         End If
 
-        currentChannelBeforeLoop = startChannel
+        currentChannel = startChannel
         ' The start channel counts as used without its contents being read.
         analysis.UsedChannels.Add(startChannel)
 
@@ -284,17 +284,17 @@ Partial Public Class CatManager
             End If
             Thread.Sleep(150)
 
-            currentChannelBeforeLoop = GetMemoryChannel()
-            If currentChannelBeforeLoop < 1 OrElse currentChannelBeforeLoop > 117 Then
+            currentChannel = GetMemoryChannel()
+            If currentChannel < 1 OrElse currentChannel > 117 Then
                 Return Nothing
             End If
 
-            If currentChannelBeforeLoop = startChannel Then
+            If currentChannel = startChannel Then
                 Exit For
             End If
 
-            If Not analysis.UsedChannels.Contains(currentChannelBeforeLoop) Then
-                analysis.UsedChannels.Add(currentChannelBeforeLoop)
+            If Not analysis.UsedChannels.Contains(currentChannel) Then
+                analysis.UsedChannels.Add(currentChannel)
             End If
         Next
 
@@ -586,8 +586,7 @@ Partial Public Class CatManager
                             ' The name is the 12 characters just before the closing ";". In a
                             ' 41-character reply it spans indexes 28 to 39.
                             Dim nameStart As Integer = line.Length - 13
-                            Dim memoryName As String = line.Substring(nameStart, 12)
-                            Return memoryName.TrimEnd()
+                            Return line.Substring(nameStart, 12).TrimEnd()
                         End If
                     End If
                 End While
@@ -616,9 +615,8 @@ Partial Public Class CatManager
 
             ' Success means the radio reports the requested channel 250 ms after the write.
             Thread.Sleep(250)
-            Dim currentChannel As Integer = GetMemoryChannel()
 
-            Return (currentChannel = channel)
+            Return GetMemoryChannel() = channel
         Catch ex As IO.IOException
             RaiseEvent StatusChanged("error: Connection lost while selecting memory channel.")
             Return False

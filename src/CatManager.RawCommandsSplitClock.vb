@@ -409,8 +409,7 @@ Partial Public Class CatManager
             Thread.Sleep(300)
 
             ' VFO A is confirmed with a single read-back and no retry, unlike VFO B.
-            Dim response As Long = GetFrequency()
-            Return response = frequencyHz
+            Return GetFrequency() = frequencyHz
 
         Catch ex As IO.IOException
             RaiseEvent StatusChanged("error: Connection lost while setting VFO A frequency.")
@@ -488,9 +487,7 @@ Partial Public Class CatManager
             ' Up to five read-backs are made, 150 ms apart, because the new state may not be
             ' reported immediately.
             For attempt As Integer = 1 To 5
-                Dim currentState As Integer = GetSplitState()
-
-                If currentState = expected Then
+                If GetSplitState() = expected Then
                     Return True
                 End If
 
@@ -516,9 +513,7 @@ Partial Public Class CatManager
             Return False
         End If
 
-        Dim newState As Boolean = (currentState = 0)
-
-        Return SetSplit(newState)
+        Return SetSplit(currentState = 0)
     End Function
 
     Public Function GetVFOBFrequency() As Long

@@ -653,10 +653,10 @@ Partial Public Class CatManager
 
         Try
             ' value is 0 or 1 here, so ToString yields one digit, giving "EX0620;" or "EX0621;".
-            Dim powerCommand As String = "EX062" & value.ToString() & ";"
+            Dim dataModeCommand As String = "EX062" & value.ToString() & ";"
 
             SyncLock readLock
-                serial.Write(powerCommand)
+                serial.Write(dataModeCommand)
             End SyncLock
 
             ' Give the rig time to apply the change before verifying.

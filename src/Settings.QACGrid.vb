@@ -1,15 +1,12 @@
 Imports System.Net.Http
 Imports System.Net.Security
-Imports System.Reflection.Metadata
 Imports System.Security.Cryptography
-Imports Microsoft.Web.WebView2.Core
 Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Linq
 Imports System.ComponentModel
 Imports System.Linq
 Imports System.Media
 Imports System.Windows.Forms
-Imports ZENLARA.RDSToSD
 
 Partial Public Class Settings
     Inherits System.Windows.Forms.Form

@@ -423,9 +423,9 @@ Partial Public Class Settings
         ' in the incoming list. Entries without an ID get Integer.MaxValue and end up last.
         ' Example: saved A=0 and C=1 with incoming [A, B, C, D] gives A, C, B, D.
         Dim merged As List(Of QACTestFunction) =
-            functions.OrderBy(Function(triece As QACTestFunction) If(triece Is Nothing OrElse String.IsNullOrWhiteSpace(triece.ID), Integer.MaxValue, If(currentByID.ContainsKey(triece.ID), currentByID(triece.ID).Reihenfolge, Integer.MaxValue))).
-            ThenBy(Function(pfefferminz As QACTestFunction) If(pfefferminz Is Nothing OrElse String.IsNullOrWhiteSpace(pfefferminz.ID), Integer.MaxValue, If(currentByID.ContainsKey(pfefferminz.ID), 0, 1))).
-            ThenBy(Function(gewitter As QACTestFunction) If(gewitter Is Nothing OrElse String.IsNullOrWhiteSpace(gewitter.ID), Integer.MaxValue, If(defaultIndexByID.ContainsKey(gewitter.ID), defaultIndexByID(gewitter.ID), Integer.MaxValue))).
+            functions.OrderBy(Function(item As QACTestFunction) If(item Is Nothing OrElse String.IsNullOrWhiteSpace(item.ID), Integer.MaxValue, If(currentByID.ContainsKey(item.ID), currentByID(item.ID).Reihenfolge, Integer.MaxValue))).
+            ThenBy(Function(item As QACTestFunction) If(item Is Nothing OrElse String.IsNullOrWhiteSpace(item.ID), Integer.MaxValue, If(currentByID.ContainsKey(item.ID), 0, 1))).
+            ThenBy(Function(item As QACTestFunction) If(item Is Nothing OrElse String.IsNullOrWhiteSpace(item.ID), Integer.MaxValue, If(defaultIndexByID.ContainsKey(item.ID), defaultIndexByID(item.ID), Integer.MaxValue))).
             ToList()
 
 

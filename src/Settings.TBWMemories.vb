@@ -32,7 +32,7 @@ Partial Public Class Settings
         ''' mode, then "ohne Namen". The picker list uses Consolas so these fixed widths line up.
         ''' </summary>
         Public Overrides Function ToString() As String
-            Dim freqMHz As Double = CDbl(FrequencyHz) / 1000000.0
+            Dim freqMHz As Double = FrequencyHz / 1000000.0
             Dim displayName As String = If(String.IsNullOrWhiteSpace(Name), "ohne Namen", Name)
 
             Return Channel.ToString("00") & "   " &
@@ -456,7 +456,7 @@ Partial Public Class Settings
             Return
         End If
 
-        Dim freqMHz As Double = CDbl(memoryDetails.FrequencyHz) / 1000000.0
+        Dim freqMHz As Double = memoryDetails.FrequencyHz / 1000000.0
 
         lbl2ndF.Text = freqMHz.ToString("0.000000") & " MHz"
 
@@ -507,7 +507,7 @@ Partial Public Class Settings
             Return
         End If
 
-        Dim freqMHz As Double = CDbl(memoryDetails.FrequencyHz) / 1000000.0
+        Dim freqMHz As Double = memoryDetails.FrequencyHz / 1000000.0
 
         lbl3rdF.Text = freqMHz.ToString("0.000000") & " MHz"
 

@@ -244,12 +244,12 @@ Partial Public Class Settings
             End Sub
 
             AddHandler memoryList.KeyDown,
-            Sub(senderl As Object, el As System.Windows.Forms.KeyEventArgs)
-                If el.KeyCode = Keys.Enter Then
+            Sub(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+                If e.KeyCode = Keys.Enter Then
                     If memoryList.SelectedItem IsNot Nothing Then
                         selectForm.DialogResult = DialogResult.OK
                         selectForm.Close()
-                        el.Handled = True
+                        e.Handled = True
                     End If
                 End If
             End Sub

@@ -150,15 +150,13 @@ Partial Public Class Settings
 
             ' Active is stored as "Yes"/"No" text. Anything but exactly "Yes", including an empty
             ' cell, reads as inactive. Empty cells become "".
-            Dim r As New AlarmRule() With {
+            rules.Add(New AlarmRule() With {
                     .Active = (If(row.Cells("Active").Value, "").ToString() = "Yes"),
                     .AlertType = If(row.Cells("AlertType").Value, "").ToString(),
                     .SearchValue = If(row.Cells("SearchValue").Value, "").ToString(),
                     .Band = If(row.Cells("Band").Value, "").ToString(),
                     .Mode = If(row.Cells("Mode").Value, "").ToString()
-                }
-
-            rules.Add(r)
+                })
         Next
 
         Return rules

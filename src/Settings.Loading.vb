@@ -383,8 +383,7 @@ Partial Public Class Settings
             Dim warningMsg = "Achtung. Mindestens einer der ausgewählten Speicher liegt außerhalb des VHF/UHF-Bereichs. Tri-Band-Watch kann dadurch häufig zwischen Kurzwelle und VHF/UHF umschalten. Dabei werden interne Umschaltrelais des Funkgerätes beansprucht und können schneller verschleißen. Möchten Sie Tri-Band-Watch trotzdem aktivieren?"
             If My.Settings.myHelp Then SpeechManager.Speak(warningMsg)
             ' Button2, "No", is the default, so pressing Enter does not confirm the warning.
-            Dim dr = MessageBox.Show(warningMsg, "Tri-Band-Watch", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
-            If dr <> DialogResult.Yes Then
+            If MessageBox.Show(warningMsg, "Tri-Band-Watch", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then
                 cbTBW.Checked = False
                 Exit Sub
             End If

@@ -163,9 +163,7 @@ Partial Public Class Settings
         functions = LoadQACConfiguration(functions)
 
         ' Filtere die Liste, um nur die aktivierten Funktionen zu erhalten
-        Dim activeFunctions = functions.Where(Function(item) item.Aktiv).Select(Function(item) item.Funktion).ToList()
-
-        Return activeFunctions
+        Return functions.Where(Function(item) item.Aktiv).Select(Function(item) item.Funktion).ToList()
     End Function
 
     ''' <summary>

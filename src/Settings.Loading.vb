@@ -149,10 +149,10 @@ Partial Public Class Settings
         numTBWMEM1_ValueChanged(numTBWMEM1, EventArgs.Empty)
         numTBWMEM2_ValueChanged(numTBWMEM2, EventArgs.Empty)
         numTBWMEM3_ValueChanged(numTBWMEM3, EventArgs.Empty)
-        Dim activeForm = TryCast(Application.OpenForms("Form1"), Form1)
+        Dim mainForm = TryCast(Application.OpenForms("Form1"), Form1)
         ' Reflects whether Form1 is actually running the watch, not a stored flag. It is Off when
         ' Form1 is not open.
-        cbTBW.Checked = (activeForm IsNot Nothing AndAlso activeForm.IsTBWRunning)
+        cbTBW.Checked = (mainForm IsNot Nothing AndAlso mainForm.IsTBWRunning)
         UpdateTBWCheckBoxText()
         chkQACConfirmChanges.Checked = My.Settings.myQACConfirmChanges
 

@@ -129,21 +129,21 @@ Partial Public Class Settings
     ''' Entries starting with "-" are headers and never trigger a filter.
     ''' </summary>
     Private Sub cbxQACFilter_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxQACFilter.SelectedIndexChanged
-        ' 1. Prüfen, ob ein Auswahlwechsel ausgelöst wurde (außer beim initialen Laden)
+        ' Prüfen, ob ein Auswahlwechsel ausgelöst wurde (außer beim initialen Laden)
 
         If isVisualLoading Then Return ' Beim initialen Laden nicht filtern
 
-        ' 2. Sicherstellen, dass die Auswahl gültig ist (kein Header-Tag wie "-- Alle Funktionen") ---
+        ' Sicherstellen, dass die Auswahl gültig ist (kein Header-Tag wie "-- Alle Funktionen") ---
 
         If cbxQACFilter.SelectedItem Is Nothing OrElse
            cbxQACFilter.SelectedItem.ToString().StartsWith("-") Then
             Return ' Wenn ein Header-Tag oder nichts ausgewählt ist, nicht filtern
         End If
 
-        ' 3. Den Filter anwenden
+        ' Den Filter anwenden
         ApplyQACFilter()
 
-        ' 4. Fokus auf das DataGridView setzen ---
+        ' Fokus auf das DataGridView setzen ---
         ' Dies geschieht verzögert, um sicherzustellen, dass das UI nach dem Filtern bereit ist.
 
         Me.BeginInvoke(Sub()

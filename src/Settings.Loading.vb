@@ -149,10 +149,10 @@ Partial Public Class Settings
         numTBWMEM1_ValueChanged(numTBWMEM1, EventArgs.Empty)
         numTBWMEM2_ValueChanged(numTBWMEM2, EventArgs.Empty)
         numTBWMEM3_ValueChanged(numTBWMEM3, EventArgs.Empty)
-        Dim activeForm = TryCast(Application.OpenForms("Form1"), Form1)
+        Dim mainForm = TryCast(Application.OpenForms("Form1"), Form1)
         ' Reflects whether Form1 is actually running the watch, not a stored flag. It is Off when
         ' Form1 is not open.
-        cbTBW.Checked = (activeForm IsNot Nothing AndAlso activeForm.IsTBWRunning)
+        cbTBW.Checked = (mainForm IsNot Nothing AndAlso mainForm.IsTBWRunning)
         UpdateTBWCheckBoxText()
         chkQACConfirmChanges.Checked = My.Settings.myQACConfirmChanges
 
@@ -383,8 +383,7 @@ Partial Public Class Settings
             Dim warningMsg = "Achtung. Mindestens einer der ausgewählten Speicher liegt außerhalb des VHF/UHF-Bereichs. Tri-Band-Watch kann dadurch häufig zwischen Kurzwelle und VHF/UHF umschalten. Dabei werden interne Umschaltrelais des Funkgerätes beansprucht und können schneller verschleißen. Möchten Sie Tri-Band-Watch trotzdem aktivieren?"
             If My.Settings.myHelp Then SpeechManager.Speak(warningMsg)
             ' Button2, "No", is the default, so pressing Enter does not confirm the warning.
-            Dim dr = MessageBox.Show(warningMsg, "Tri-Band-Watch", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
-            If dr <> DialogResult.Yes Then
+            If MessageBox.Show(warningMsg, "Tri-Band-Watch", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then
                 cbTBW.Checked = False
                 Exit Sub
             End If

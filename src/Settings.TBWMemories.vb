@@ -32,7 +32,7 @@ Partial Public Class Settings
         ''' mode, then "ohne Namen". The picker list uses Consolas so these fixed widths line up.
         ''' </summary>
         Public Overrides Function ToString() As String
-            Dim freqMHz As Double = CDbl(FrequencyHz) / 1000000.0
+            Dim freqMHz As Double = FrequencyHz / 1000000.0
             Dim displayName As String = If(String.IsNullOrWhiteSpace(Name), "ohne Namen", Name)
 
             Return Channel.ToString("00") & "   " &
@@ -129,21 +129,21 @@ Partial Public Class Settings
     ''' Entries starting with "-" are headers and never trigger a filter.
     ''' </summary>
     Private Sub cbxQACFilter_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxQACFilter.SelectedIndexChanged
-        ' 1. Prüfen, ob ein Auswahlwechsel ausgelöst wurde (außer beim initialen Laden)
+        ' Prüfen, ob ein Auswahlwechsel ausgelöst wurde (außer beim initialen Laden)
 
         If isVisualLoading Then Return ' Beim initialen Laden nicht filtern
 
-        ' 2. Sicherstellen, dass die Auswahl gültig ist (kein Header-Tag wie "-- Alle Funktionen") ---
+        ' Sicherstellen, dass die Auswahl gültig ist (kein Header-Tag wie "-- Alle Funktionen") ---
 
         If cbxQACFilter.SelectedItem Is Nothing OrElse
            cbxQACFilter.SelectedItem.ToString().StartsWith("-") Then
             Return ' Wenn ein Header-Tag oder nichts ausgewählt ist, nicht filtern
         End If
 
-        ' 3. Den Filter anwenden
+        ' Den Filter anwenden
         ApplyQACFilter()
 
-        ' 4. Fokus auf das DataGridView setzen ---
+        ' Fokus auf das DataGridView setzen ---
         ' Dies geschieht verzögert, um sicherzustellen, dass das UI nach dem Filtern bereit ist.
 
         Me.BeginInvoke(Sub()
@@ -163,9 +163,7 @@ Partial Public Class Settings
         functions = LoadQACConfiguration(functions)
 
         ' Filtere die Liste, um nur die aktivierten Funktionen zu erhalten
-        Dim activeFunctions = functions.Where(Function(item) item.Aktiv).Select(Function(item) item.Funktion).ToList()
-
-        Return activeFunctions
+        Return functions.Where(Function(item) item.Aktiv).Select(Function(item) item.Funktion).ToList()
     End Function
 
     ''' <summary>
@@ -244,12 +242,12 @@ Partial Public Class Settings
             End Sub
 
             AddHandler memoryList.KeyDown,
-            Sub(senderl As Object, el As System.Windows.Forms.KeyEventArgs)
-                If el.KeyCode = Keys.Enter Then
+            Sub(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+                If e.KeyCode = Keys.Enter Then
                     If memoryList.SelectedItem IsNot Nothing Then
                         selectForm.DialogResult = DialogResult.OK
                         selectForm.Close()
-                        el.Handled = True
+                        e.Handled = True
                     End If
                 End If
             End Sub
@@ -456,7 +454,7 @@ Partial Public Class Settings
             Return
         End If
 
-        Dim freqMHz As Double = CDbl(memoryDetails.FrequencyHz) / 1000000.0
+        Dim freqMHz As Double = memoryDetails.FrequencyHz / 1000000.0
 
         lbl2ndF.Text = freqMHz.ToString("0.000000") & " MHz"
 
@@ -507,7 +505,7 @@ Partial Public Class Settings
             Return
         End If
 
-        Dim freqMHz As Double = CDbl(memoryDetails.FrequencyHz) / 1000000.0
+        Dim freqMHz As Double = memoryDetails.FrequencyHz / 1000000.0
 
         lbl3rdF.Text = freqMHz.ToString("0.000000") & " MHz"
 

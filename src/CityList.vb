@@ -163,10 +163,10 @@ Public Class CityList
             Return ""
         End If
 
-        Dim matchSuccess = Regex.Match(displayName, "\b\d{4,6}\b")
+        Dim postCodeMatch = Regex.Match(displayName, "\b\d{4,6}\b")
 
-        If matchSuccess.Success Then
-            Return matchSuccess.Value.Trim()
+        If postCodeMatch.Success Then
+            Return postCodeMatch.Value.Trim()
         End If
 
         Return ""
@@ -174,7 +174,7 @@ Public Class CityList
 
     Private Async Sub CityList_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        Me.Text = Form1.Text.ToString
+        Me.Text = Form1.Text
         Me.Cursor = Cursors.WaitCursor
         Me.KeyPreview = True
 
@@ -403,8 +403,7 @@ Public Class CityList
         If gespeicherteOrte.ContainsKey(suchtext) Then
             ' A cache hit skips the rate limit and the country filter. The key is the exact typed
             ' text, compared case-sensitively.
-            Dim gespeicherterOrt = gespeicherteOrte(suchtext)
-            Return gespeicherterOrt
+            Return gespeicherteOrte(suchtext)
         End If
 
         ' --- Rate-Limiting einhalten ---
@@ -424,9 +423,9 @@ Public Class CityList
             Return Nothing
         End If
 
-        For Each anfangsOrte In jsonArray
+        For Each treffer In jsonArray
 
-            Dim addressObj As JObject = TryCast(anfangsOrte("address"), JObject)
+            Dim addressObj As JObject = TryCast(treffer("address"), JObject)
             Dim country As String = ""
             Dim countryCode As String = ""
             Dim postCode As String = ""
@@ -451,9 +450,9 @@ Public Class CityList
             ' Coordinates arrive as JSON strings and are parsed with the invariant culture
             ' regardless of the system setting.
             Dim loc As New GeoLocation With {
-                .DisplayName = CleanTextForDisplay(anfangsOrte("display_name").ToString()),
-                .Lat = Double.Parse(anfangsOrte("lat").ToString(), Globalization.CultureInfo.InvariantCulture),
-                .Lon = Double.Parse(anfangsOrte("lon").ToString(), Globalization.CultureInfo.InvariantCulture),
+                .DisplayName = CleanTextForDisplay(treffer("display_name").ToString()),
+                .Lat = Double.Parse(treffer("lat").ToString(), Globalization.CultureInfo.InvariantCulture),
+                .Lon = Double.Parse(treffer("lon").ToString(), Globalization.CultureInfo.InvariantCulture),
                 .Country = country,
                 .CountryCode = countryCode,
                 .PostCode = postCode
@@ -499,18 +498,18 @@ Public Class CityList
             Next
             Me.Opacity = 1
             MessageBox.Show("Mehrere Orte gefunden. Bitte Ort auswählen.")
-            Dim checkauswahl = -1
+            Dim auswahlIndex = -1
             ' Polls every 200 ms and returns only after an entry is selected in lbAuswahl. Once the
             ' form is closed or another run has started and refills the list, it cancels instead.
             Do
                 Await Task.Delay(200)
                 If IsDisposed OrElse lauf <> rechenLauf Then Throw New OperationCanceledException()
                 If lbAuswahl.SelectedIndex >= 0 Then
-                    checkauswahl = lbAuswahl.SelectedIndex
+                    auswahlIndex = lbAuswahl.SelectedIndex
                 End If
-            Loop Until checkauswahl >= 0
-            SpeichernCsv(suchtext, resultList(checkauswahl))
-            Return resultList(checkauswahl)
+            Loop Until auswahlIndex >= 0
+            SpeichernCsv(suchtext, resultList(auswahlIndex))
+            Return resultList(auswahlIndex)
         End If
 
     End Function
@@ -636,6 +635,6 @@ Public Class CityList
         Next
 
         ' Mindestanteil identischer Wörter (bezogen auf den kleineren Namen)
-        Return CDbl(matchCount) / smaller.Count >= 0.8
+        Return matchCount / smaller.Count >= 0.8
     End Function
 End Class

@@ -38,17 +38,17 @@ Public Class SpeechManager
     ''' </summary>
     Public Shared Sub SpeakQACValue(functionName As String, value As String)
         Dim now As DateTime = DateTime.Now
-        Dim pointer As Boolean = False
+        Dim valueOnly As Boolean = False
 
         ' Repeats of the same function within 10 seconds speak only the value. "Filter 5" at t=0
         ' then "Filter 6" at t=4 speaks just "6".
         If lastQACValueFunction = functionName Then
             If (now - lastQACValueTime).TotalSeconds <= 10 Then
-                pointer = True
+                valueOnly = True
             End If
         End If
 
-        If pointer Then
+        If valueOnly Then
             SpeakQAC(value)
         Else
             SpeakQAC(functionName & " " & value)
@@ -192,9 +192,8 @@ Public Class SpeechManager
 
         ElseIf TypeOf ctrl Is CheckBox Then
             Dim chk = DirectCast(ctrl, CheckBox)
-            Dim valText As String = labelText.ToString()
             Dim status As String = If(chk.Checked, "aktiviert", "nicht aktiviert")
-            Speak($"{valText} {status}")
+            Speak($"{labelText} {status}")
 
         ElseIf TypeOf ctrl Is TrackBar Then
             Dim trk = DirectCast(ctrl, TrackBar)

@@ -183,7 +183,7 @@ Public Class MagnifierForm
         ' Clamps to the work area of the screen showing the form named Form1, not the screen under
         ' the cursor. Right/bottom are applied last, so a window larger than the area overflows to
         ' the left and top.
-        Dim screenArea = Screen.FromControl(DirectCast(Application.OpenForms("Form1"), Control)).WorkingArea
+        Dim screenArea = Screen.FromControl(Application.OpenForms("Form1")).WorkingArea
         If Me.Left < screenArea.Left Then Me.Left = screenArea.Left
         If Me.Top < screenArea.Top Then Me.Top = screenArea.Top
         If Me.Right > screenArea.Right Then Me.Left = screenArea.Right - Me.Width

@@ -45,8 +45,8 @@ Public Class NavBar
     ''' <summary>
     ''' True while the Settings window is open: its button is then disabled.
     ''' </summary>
-    Public Sub SetSettingsButtonsEnabled(enabled As Boolean)
-        btnSettings.Enabled = Not enabled
+    Public Sub SetSettingsButtonsEnabled(settingsOpen As Boolean)
+        btnSettings.Enabled = Not settingsOpen
     End Sub
 
     Private Sub NavBar_ResizeEnd(sender As Object, e As EventArgs) Handles Me.ResizeEnd, Me.Move

@@ -293,15 +293,15 @@ Partial Public Class CatManager
     ''' </summary>
     Public Class MemoryChannelDetails
 
-        Public Property Channel As Integer                  ' Channel number (001-500)
+        Public Property Channel As Integer                  ' Channel number (001-117)
         Public Property FrequencyHz As Long                 ' Frequency in Hz
         Public Property ClarifierOffset As Integer          ' Clarifier offset in Hz
         Public Property RXClarifierEnabled As Boolean       ' RX clarifier on/off
         Public Property TXClarifierEnabled As Boolean       ' TX clarifier on/off
-        Public Property ModeCode As String                  ' Mode code (00-12)
+        Public Property ModeCode As String                  ' Mode code (1-9, A-E)
         Public Property ModeName As String                  ' Human-readable mode name
         Public Property IsMemoryMode As Boolean             ' True if VFO/Memory in memory mode
-        Public Property ToneMode As Integer                 ' Tone mode: 0=OFF, 1=Enc, 2=Enc/Dec, 3=DCS
+        Public Property ToneMode As Integer                 ' Tone mode 0-4, as GetToneModeName names it
         Public Property RepeaterShift As Integer            ' Repeater shift: 0=Simplex, 1=Plus, 2=Minus
 
     End Class
@@ -330,8 +330,8 @@ Partial Public Class CatManager
         Public Property ClarifierOffset As Integer         ' VFO A clarifier offset
         Public Property RXClarifierEnabled As Boolean      ' VFO A RX clarifier on/off
         Public Property TXClarifierEnabled As Boolean      ' VFO A TX clarifier on/off
-        Public Property ModeCode As String                 ' Mode code (00-12)
-        Public Property ToneMode As Integer                ' Tone mode: 0=OFF, 1=Enc, 2=Enc/Dec, 3=DCS
+        Public Property ModeCode As String                 ' Mode code (1-9, A-E)
+        Public Property ToneMode As Integer                ' Tone mode 0-4, as GetToneModeName names it
         Public Property RepeaterShift As Integer           ' Repeater shift: 0=Simplex, 1=Plus, 2=Minus
 
 

@@ -2,10 +2,6 @@ Imports System.IO.Ports
 
 Partial Public Class CatManager
 
-    ' ============================================================================
-    '  Kenwood-specific Support
-    ' ============================================================================
-
     ''' <summary>
     ''' Queries the current notch frequency from the radio.
     ''' </summary>

@@ -78,7 +78,7 @@ Partial Public Class CatManager
 
         ' The finished command is "MT", the 25-character settings record, a "0", the 12-character
         ' name and ";", 41 characters in all. For channel 5 on 14074000 Hz, mode 2, clarifier off
-        ' and no tone or shift, it is "MT005014074000+000000200000000" followed by the padded name
+        ' and no tone or shift, it is "MT005014074000+0000002000000" followed by the padded name
         ' and ";".
         Dim setCommand As String = "MT" & settingsText & "0" & nameField12 & ";"
 

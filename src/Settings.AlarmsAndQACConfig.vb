@@ -13,8 +13,6 @@ Imports Newtonsoft.Json.Linq
 Partial Public Class Settings
     Inherits System.Windows.Forms.Form
 
-    'Timer Variable
-
 
 #Region "Subs/Funktionen"
 #Disable Warning IDE0051 ' Nicht verwendete private Member entfernen

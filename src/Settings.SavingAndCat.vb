@@ -408,7 +408,7 @@ Partial Public Class Settings
         My.Settings.Save()
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btnInfoSubscriber.Click
+    Private Sub btnInfoSubscriber_Click(sender As Object, e As EventArgs) Handles btnInfoSubscriber.Click
         MessageBox.Show("Diese Funktion steht nur für Anwender zur Verfügung, die bei QRZ.com Subscriber sind.", "Hinweis", MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 

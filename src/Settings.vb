@@ -9,10 +9,6 @@ Partial Public Class Settings
 
     Friend WithEvents cbDNRAlwaysOn As CheckBox
 
-    'Read RIG LIST
-
-    'FontStyles zum schnellen austausch !
-
     ''' <summary>
     ''' Dim at class level declares a Private field. The BindingList raises ListChanged on Add,
     ''' Remove and item replacement, while the plain List raises no events. A change made only to
@@ -20,7 +16,4 @@ Partial Public Class Settings
     ''' </summary>
     Dim qacTestFunctions As BindingList(Of QACTestFunction)
     Dim allQACTestFunctions As List(Of QACTestFunction)
-    ' Timer für verzögertes Speichern (verhindert zu häufige Speichervorgänge)
-
-    'TBW
 End Class

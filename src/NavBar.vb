@@ -45,7 +45,7 @@ Public Class NavBar
     ''' <summary>
     ''' True while the Settings window is open: its button is then disabled.
     ''' </summary>
-    Public Sub SetSettingsButtonsEnabled(settingsOpen As Boolean)
+    Public Sub SetSettingsWindowOpen(settingsOpen As Boolean)
         btnSettings.Enabled = Not settingsOpen
     End Sub
 

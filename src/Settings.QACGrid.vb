@@ -316,15 +316,15 @@ Partial Public Class Settings
     End Sub
 
     ''' <summary>
-    ''' Turns the main window's settings buttons back off. Shown turns them on, so they are enabled
-    ''' only while this window is open. Nothing happens if no Form1 is open or its NavBar is
-    ''' disposed.
+    ''' Tells the main window's NavBar that this window has closed, so its Settings button is
+    ''' enabled again. Shown disables it while this window is open. Nothing happens if no Form1 is
+    ''' open or its NavBar is disposed.
     ''' </summary>
     Private Sub Settings_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Dim form1 As Form1 = Application.OpenForms.OfType(Of Form1)().FirstOrDefault()
 
         If form1 IsNot Nothing AndAlso form1.NavBar IsNot Nothing AndAlso Not form1.NavBar.IsDisposed Then
-            form1.NavBar.SetSettingsButtonsEnabled(False)
+            form1.NavBar.SetSettingsWindowOpen(False)
         End If
     End Sub
 
@@ -345,7 +345,7 @@ Partial Public Class Settings
         Dim form1 As Form1 = Application.OpenForms.OfType(Of Form1)().FirstOrDefault()
 
         If form1 IsNot Nothing AndAlso form1.NavBar IsNot Nothing AndAlso Not form1.NavBar.IsDisposed Then
-            form1.NavBar.SetSettingsButtonsEnabled(True)
+            form1.NavBar.SetSettingsWindowOpen(True)
         End If
     End Sub
 

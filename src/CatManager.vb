@@ -261,7 +261,8 @@ Partial Public Class CatManager
     End Function
 
     Public Function SetXIT(enabled As Boolean) As Boolean
-        SendCommand(If(enabled, "XT1;", "XT0;"))
+        Dim expected = If(enabled, "XT1;", "XT0;")
+        SendCommand(expected)
 
         ' The pause lets the radio apply the change before the read-back. True is returned only if
         ' the read-back shows the requested state.
@@ -270,7 +271,6 @@ Partial Public Class CatManager
         Dim responses = ExecuteRawCATCommand("XT;", 1500)
         If responses Is Nothing OrElse responses.Count = 0 Then Return False
 
-        Dim expected = If(enabled, "XT1;", "XT0;")
         For Each reply In responses
             If reply.Trim().ToUpperInvariant() = expected Then Return True
         Next

@@ -214,6 +214,7 @@ Partial Class AlarmRuleForm
         ' ToolTip1
         ' 
         ToolTip1.AutomaticDelay = 0
+        ToolTip1.AutoPopDelay = 32767
         ToolTip1.BackColor = SystemColors.ControlText
         ToolTip1.ForeColor = SystemColors.Info
         ToolTip1.ShowAlways = True

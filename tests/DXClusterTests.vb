@@ -259,6 +259,37 @@ Public Class DXClusterTests
     End Sub
 
     <Fact>
+    Public Sub TheDXCCHintStaysWhileTheMouseRestsOnTheSearchValue()
+        MySettings.Default.myDXAlarmRules = "[]"
+        MySettings.Default.myDXClusterVisible = False
+        Dim main = Ui.StartMainWindow()
+        Ui.Press(main, Keys.F11)
+        Dim settings = Ui.OpenForm(Of Settings)()
+        Dim hint = ""
+        ' The pointer rests on the search value box; a fault while the hint shows leaves hint empty and closes the dialog.
+        Ui.OnDialog = Sub(dialog)
+                          Dim ruleForm = TryCast(dialog, AlarmRuleForm)
+                          If ruleForm Is Nothing Then
+                              dialog.DialogResult = DialogResult.Cancel
+                              Return
+                          End If
+                          dialog.BeginInvoke(New Action(Sub()
+                                                            Try
+                                                                ruleForm.cmbAlarmType.Text = "Country / DXCC"
+                                                                Cursor.Position = ruleForm.tbAlarmValue.PointToScreen(New Point(5, 5))
+                                                                Ui.Pump(1000)
+                                                                hint = ruleForm.ToolTip1.GetToolTip(ruleForm.tbAlarmValue)
+                                                            Finally
+                                                                ruleForm.btnCancel.PerformClick()
+                                                            End Try
+                                                        End Sub))
+                      End Sub
+        Ui.Click(settings.btnNew)
+        Assert.Equal("Double-click to select a DXCC entity.", hint)
+        Assert.Equal("[]", MySettings.Default.myDXAlarmRules)
+    End Sub
+
+    <Fact>
     Public Sub SettingsShowTheStoredAlarmOptionsAndTestPushReachesTheTarget()
         MySettings.Default.myDXClusterVisible = False
         ' No DX box changes when the Settings window loads.
